@@ -153,29 +153,38 @@ Public Class GridRow
         ' the grid is still refreshed.
         If outputFile.EndsWith(".doc") Then
             _wordOutputFullPath = outputFile
-            ' The link text is the part after the last backslash, so "C:\out\a.doc" gives "a.doc".
-            ' A path with no backslash is kept whole, because -1 + 1 = 0.
-            _wordOutputLink = outputFile.Substring(outputFile.LastIndexOf("\", outputFile.Length) + 1)
+            ' The link text is the part after the last backslash or slash, so "C:\out\a.doc" gives
+            ' "a.doc". A path with neither is kept whole, because -1 + 1 = 0.
+            _wordOutputLink = outputFile.Substring(outputFile.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1)
         End If
         If outputFile.EndsWith(".rmd") Then
             _rmdOutputFullPath = outputFile
-            _rmdOutputLink = outputFile.Substring(outputFile.LastIndexOf("\", outputFile.Length) + 1)
+            _rmdOutputLink = outputFile.Substring(outputFile.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1)
         End If
 
         ParentGrid.updateRpt()
     End Sub
-    'Returns true when no report processor is active
+    'Starts the report processor thread that shows this row as processing until doneProcessing
+    Public Sub setProcessing()
+        _reportProcessor = New ReportProcessor(Me, _parentGrid, System.Threading.Thread.CurrentThread)
+        _processorThread = New System.Threading.Thread(AddressOf _reportProcessor.setReportProcessing)
+        _processorThread.IsBackground = True
+        _processorThread.Start()
+    End Sub
+    'Returns true while a report processor is active
     Public Function isProcessing() As Boolean
-        Return _reportProcessor Is Nothing And _reportProcessor Is Nothing
+        Return Not _reportProcessor Is Nothing
     End Function
     'called by the row's processing thread before exiting
     Public Sub doneProcessing(ByVal status As String)
         ' Clearing ShouldContinue alone is not enough, because the loop checks it only once every
         ' four updates, about 2 seconds. The interrupt wakes the sleeping thread. Its exception is
-        ' swallowed inside the loop, which then sees the flag and exits.
+        ' swallowed inside the loop, which then sees the flag and exits; the join waits for that,
+        ' so the thread cannot overwrite the status set below.
         If Not _processorThread Is Nothing And Not _reportProcessor Is Nothing Then
             _reportProcessor.ShouldContinue = False
             _processorThread.Interrupt()
+            _processorThread.Join()
             _reportProcessor = Nothing
             _processorThread = Nothing
         End If
@@ -223,8 +232,8 @@ Public Class GridRow
         End Get
         Set(ByVal value As String)
             _rptFullPathFileName = value
-            ' For example, "C:\rpts\x.rpt" gives "x.rpt".
-            _rptFileName = _rptFullPathFileName.Substring(_rptFullPathFileName.LastIndexOf("\") + 1)
+            ' For example, "C:\rpts\x.rpt" or "/rpts/x.rpt" gives "x.rpt".
+            _rptFileName = _rptFullPathFileName.Substring(_rptFullPathFileName.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1)
         End Set
     End Property
     'The output word document from extraction
