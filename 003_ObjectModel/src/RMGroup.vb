@@ -1,3 +1,5 @@
+Imports CrystalDecisions.ReportAppServer.DataDefModel
+
 ''' <summary>
 ''' A snapshot of one report group, with every value set once in the constructor. The filter is
 ''' passed in before the group exists, so its link back to this group is set afterwards through
@@ -71,6 +73,45 @@ Public Class RMGroup
 End Class
 
 Public Class RMGroupFactory
+    ''' <summary>
+    ''' One RMGroup per report group, in order, named "Group #1", "Group #2" and so on. A group on a
+    ''' date breaks on its date condition (e.g. "Monthly"); other groups break on nothing. The
+    ''' formula is the group's name formula, and a group in specified order gets its filters.
+    ''' </summary>
+    Public Shared Function getRMGroups(ByVal groups As Groups, ByVal sorts As Sorts, ByVal parentRpt As RMReport) As List(Of RMGroup)
+        Dim result As New List(Of RMGroup)
+        Dim crGroup As ISCRGroup
+        Dim breakOn As String
+        Dim filter As RMGroupFilter
+        Dim group As RMGroup
+        Dim sameField As Integer
+
+        For i As Integer = 0 To groups.Count - 1
+            crGroup = groups(i)
+            breakOn = Nothing
+            If TypeOf crGroup.Options Is ISCRDateGroupOptions Then
+                breakOn = LookupHelper.getDateCondition(CType(crGroup.Options, ISCRDateGroupOptions).DateCondition)
+            End If
+            filter = Nothing
+            If TypeOf crGroup.Options Is ISCRSpecifiedGroupOptions Then
+                filter = New RMGroupFilter(CType(crGroup.Options, ISCRSpecifiedGroupOptions), "Specified Order")
+            End If
+
+            ' The n-th group on the same field takes the direction of the n-th sort on it.
+            sameField = 1
+            For j As Integer = 0 To i - 1
+                If groups(j).ConditionField.Equals(crGroup.ConditionField) Then sameField += 1
+            Next
+
+            group = New RMGroup("Group #" & (i + 1), parentRpt.getField(crGroup.ConditionField), breakOn, _
+                                getGroupSortDirection(crGroup.ConditionField, sorts, sameField), _
+                                crGroup.Options.ConditionFormulas.Formula(0).Text, filter)
+            If filter IsNot Nothing Then filter.ParentGroup = group
+            result.Add(group)
+        Next
+        Return result
+    End Function
+
     ' Get the group's sort direction
     Private Shared Function getGroupSortDirection(ByVal groupConditionField As CrystalDecisions.ReportAppServer.DataDefModel.ISCRField, _
                                                   ByVal rptSortFields As CrystalDecisions.ReportAppServer.DataDefModel.Sorts, _

@@ -159,10 +159,10 @@ Public Class RMReport
             End If
 
             _name = rpt.FilePath
-            ' The directory part is stripped only when a backslash appears after the first
-            ' character. Otherwise the whole path is used as the name.
-            If _filePath.LastIndexOf("\") > 0 Then
-                _name = _name.Substring(_name.LastIndexOf("\") + 1)
+            ' The directory part is stripped only when a backslash or slash appears after the
+            ' first character. Otherwise the whole path is used as the name.
+            If _filePath.LastIndexOfAny(New Char() {"\"c, "/"c}) > 0 Then
+                _name = _name.Substring(_name.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1)
             End If
             _summaryInfo = New RMSummaryInfo(rptClientDoc.SummaryInfo)
             _exportFormats = New RMExportFormats(printOutputController.GetSavedXMLExportFormats(), rpt.DefaultXmlExportSelection, rptClientDoc)

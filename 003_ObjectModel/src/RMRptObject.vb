@@ -47,7 +47,7 @@ Public MustInherit Class RMRptObject
             'getting the rpt part bookmark object only gets the information already 
             'available in the report and doesn't involve retrieving record data, so it is safe
             ' to do in the report only.
-            If (Not _rptPartBookmark Is Nothing) Then
+            If (Not .ReportPartBookmark Is Nothing) Then
                 _rptPartBookmark = New RMRptPartBookmark(.ReportPartBookmark)
             End If
             ' Format formulas come first, then border formulas; subclasses add theirs after these,

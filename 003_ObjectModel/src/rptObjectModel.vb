@@ -915,10 +915,10 @@ Public Class RMParameterField
             Me._isOptionalPrompt = .IsOptionalPrompt
             ' With no bound set, the min or max stays Nothing rather than holding an empty value.
             If Not .MaximumValue Is Nothing Then
-                Me._maximumValue = New RMParamFieldDiscreteValue(CType(CType(.MaximumValue, ISCRParameterFieldDiscreteValue).Value, ISCRParameterFieldDiscreteValue))
+                Me._maximumValue = New RMParamFieldDiscreteValue(CType(.MaximumValue, ISCRParameterFieldDiscreteValue))
             End If
             If Not .MinimumValue Is Nothing Then
-                Me._minimumValue = New RMParamFieldDiscreteValue(CType(CType(.MinimumValue, ISCRParameterFieldDiscreteValue).Value, ISCRParameterFieldDiscreteValue))
+                Me._minimumValue = New RMParamFieldDiscreteValue(CType(.MinimumValue, ISCRParameterFieldDiscreteValue))
             End If
             Me._parameterType = LookupHelper.GetParameterFieldType(CType(.ParameterType, Integer))
             Me._reportName = .ReportName
