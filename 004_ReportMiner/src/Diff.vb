@@ -7,7 +7,7 @@ Imports CrystalDecisions.Shared
 Imports CrystalDecisions.CrystalReports.Engine
 Imports System.Drawing.Printing
 Imports log4net
-Imports ReportMiner.ObjectModel
+Imports ObjectModel
 
 ''' <summary>
 ''' Compares two reports and writes the result to the six grids and the rich-text view of a
@@ -93,7 +93,7 @@ Public Class Diff
     ''' </summary>
     Public Shared Sub diff(ByVal gridRows As List(Of ReportMinerGrid.GridRow), ByVal rpt1Row As Integer, ByVal rpt2Row As Integer, ByVal sAction As Integer, ByVal isInEvalMode As Boolean)
         Dim Rpt1, Rpt2 As String
-        Dim RMRpt1, RMRpt2 As ReportMiner.ObjectModel.RMReport
+        Dim RMRpt1, RMRpt2 As ObjectModel.RMReport
 
         Dim diffObj As New Diff()
         Dim frmDiff As New DiffForm()
@@ -1417,14 +1417,14 @@ Public Class Diff
         s2 = item2.rmObjectText
 
         If s1 = s2 Then
-            compareCaption = Diff.CompareResultsEnum.EXACT_MATCH
+            compareCaption = CompareResultsEnum.EXACT_MATCH
             Exit Function
 
         ElseIf (s1 = "" And s2 <> "") Or (s1 <> "" And s2 = "") Then
-            compareCaption = Diff.CompareResultsEnum.NO_MATCH
+            compareCaption = CompareResultsEnum.NO_MATCH
             Exit Function
         Else
-            compareCaption = Diff.CompareResultsEnum.PARTIAL_MATCH
+            compareCaption = CompareResultsEnum.PARTIAL_MATCH
             Exit Function
         End If
 

@@ -85,12 +85,13 @@ Public Class Extract
         End Try
     End Sub
     ''' <summary>
-    ''' Word output goes to the configured document folder, always with a template and a table of
-    ''' contents.
+    ''' Word output goes to the configured document folder, always with a template (the one the
+    ''' settings choose) and a table of contents.
     ''' </summary>
     Private Shared Function getWriterConfig() As WriterConfig
         Dim config As New WriterConfig
         config.wordOutputFolder = RMConfig.DocPath
+        config.outputTemplateName = RMConfig.OutputTemplate
         config.shouldUseTemplate = True
         config.shouldShowTOC = True
         Return config

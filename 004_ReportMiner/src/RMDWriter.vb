@@ -3,7 +3,7 @@ Option Compare Text
 Imports Microsoft.VisualBasic
 Imports System.IO
 
-Imports ReportMiner.ObjectModel
+Imports ObjectModel
 
 ''' <summary>
 ''' Writes a plain-text .rmd summary, one file per report, with nesting shown by the number of
