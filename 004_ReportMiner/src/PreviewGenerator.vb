@@ -17,10 +17,14 @@ Public Class PreviewGenerator
     ''' into; the drawing does not need it.
     ''' </summary>
     Public Shared Function generatePreview(ByVal rpt As RMReport, ByVal document As Object, ByVal folder As String) As List(Of String)
+        ' The image is as wide as the widest section or the object reaching furthest right.
         Dim widthTwips As Integer = 1
         For Each area As RMArea In rpt.Areas
             For Each section As RMSection In area.Sections
                 widthTwips = Math.Max(widthTwips, section.WidthTwips)
+                For Each rptObject As RMRptObject In section.ReportObjects
+                    widthTwips = Math.Max(widthTwips, rptObject.position.LeftTwips + rptObject.position.WidthTwips)
+                Next
             Next
         Next
 

@@ -8,7 +8,7 @@ Imports System.IO
 ''' </summary>
 Public Class TemplateHelper
     Private Const defaultTemplateName As String = "Classic"
-    Private Shared ReadOnly templateFolder As String = AppDomain.CurrentDomain.BaseDirectory & "Templates\"
+    Private Shared ReadOnly templateFolder As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Templates")
 
     ''' <summary>
     ''' A VB Collection, indexed from 1, of the templates in name order.
@@ -36,7 +36,7 @@ Public Class TemplateHelper
     End Function
 
     Public Shared Function getDefaultDocTemplate() As DocumentTemplate
-        Return newDocumentTemplate(defaultTemplateName, templateFolder & defaultTemplateName & ".dot")
+        Return newDocumentTemplate(defaultTemplateName, Path.Combine(templateFolder, defaultTemplateName & ".dot"))
     End Function
 
     Private Shared Function newDocumentTemplate(ByVal name As String, ByVal path As String) As DocumentTemplate
