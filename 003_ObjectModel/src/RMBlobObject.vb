@@ -45,4 +45,22 @@ Public Class RMBlobObject
       End Set
     End Property
 
+    Public ReadOnly Property PictureFormat() As RMPictureFormat
+      Get
+        Return _PictureFormat
+      End Get
+    End Property
+
+    Public ReadOnly Property XScaling() As Double
+      Get
+        Return _XScaling
+      End Get
+    End Property
+
+    Public ReadOnly Property YScaling() As Double
+      Get
+        Return _YScaling
+      End Get
+    End Property
+
 End Class

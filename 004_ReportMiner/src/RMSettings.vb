@@ -150,6 +150,14 @@ Public Class RMSettings
         ' nonzero value as on.
         chkPromptforParms.Checked = RMConfig.PromptForParameters
 
+        'Fill Report Owners to combo from the database, once it has been made (Nothing if unreadable)
+        If Dir(RMConfig.DBPath & "RptMiner5.mdb") <> "" Then
+            For Each owner As ObjectModel.RMReportOwner In If(RMdbHelper.getReportOwners(RMConfig.DBPath & "RptMiner5.mdb"), New List(Of ObjectModel.RMReportOwner))
+                cboReportOwner.Items.Add(owner.ownerName)
+            Next
+        End If
+        cboReportOwner.Text = RMConfig.ReportOwner
+
         'Fill Available Templates to combo
         fillTemplateCombo()
         cboTemplate.Text = RMConfig.OutputTemplate

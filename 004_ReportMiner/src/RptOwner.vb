@@ -22,14 +22,8 @@ Public Class RptOwner
         ' C:\Data\RptMiner5.mdb.
         dbPath = RMConfig.DBPath & "RptMiner5.mdb"
 
-        ' Dir returns an empty string when the file is missing, so the database is created only on
-        ' first use.
-        If Dir(dbPath) = "" Then
-            Call mAM.CreateRptDatabase(dbPath)
-        End If
-
-        ' The schema upgrade runs on every load, after any creation, so owners are read from an
-        ' up-to-date schema.
+        ' The schema upgrade runs on every load, so owners are read from an up-to-date schema. On
+        ' first use, when the file is missing, it creates the database from the shell file.
         mAM.UpdateRptDatabaseSchema(dbPath)
         refreshReportOwners()
 
@@ -38,7 +32,7 @@ Public Class RptOwner
     Private Sub setRptOwnerModifyControlsVisibility(ByVal visible As Boolean)
         lblRptOwnerInstructions.Visible = visible
         txtRptOwnerText.Visible = visible
-        btnModify.Visible = visible
+        btnSave.Visible = visible
         btnCancel.Visible = visible
     End Sub
 
@@ -58,6 +52,7 @@ Public Class RptOwner
         Dim ownerList As New List(Of RMReportOwner)
         Try
             ownerList = RMdbHelper.getReportOwners(dbPath)
+            ReportOwners = ownerList
 
             Me.cboRptOwners.Items.Clear()
             Me.txtInfo.Visible = False
@@ -122,7 +117,7 @@ Public Class RptOwner
 
             If MsgBox("Are you sure you would like to delete the selected Report Owner?", _
                       MsgBoxStyle.YesNo, "Report Miner") = MsgBoxResult.Yes Then
-                RMdbHelper.deleteReportOwner(dbPath, CLng(cboRptOwners.Text))
+                RMdbHelper.deleteReportOwner(dbPath, ReportOwners(cboRptOwners.SelectedIndex).ownerId)
             End If
 
             setRptOwnerSelectControlsEnabled(True)
@@ -159,10 +154,10 @@ Public Class RptOwner
             Else
 
                 ' set object to modified value
-                aOwner = New RMReportOwner(txtRptOwnerText.Text)
+                aOwner = New RMReportOwner(txtRptOwnerText.Text, ReportOwners(cboRptOwners.SelectedIndex).ownerId)
 
                 ' set config to modified value
-                RMConfig.ReportOwner = aOwner
+                RMConfig.ReportOwner = aOwner.ownerName
 
                 'update database
                 RMdbHelper.updateReportOwner(dbPath, aOwner)

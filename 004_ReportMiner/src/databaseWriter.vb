@@ -4,9 +4,10 @@ Imports ObjectModel
 Imports ADODB
 
 ''' <summary>
-''' Writes the analysed structure of a report as rows in an Access database through ADODB. Each
-''' statement is built as SQL text: text values are quoted by formatString, and numbers and
-''' booleans are concatenated bare. Ids come from in-memory counters.
+''' Writes the analysed structure of a report as rows in an Access database through ADODB. Most
+''' statements are built as SQL text: text values are quoted by formatString, and numbers and
+''' booleans are concatenated bare; the blob and crosstab rows take their values as parameters.
+''' Ids come from in-memory counters.
 ''' </summary>
 Public Class databaseWriter : Inherits ReportWriter
 
@@ -212,9 +213,9 @@ Public Class databaseWriter : Inherits ReportWriter
     ''' <summary>
     ''' Writes one complete report. The order is required. The reports row comes first because
     ''' it sets report_id, which every later row carries. Servers and tables must exist before
-    ''' table links are resolved by name. Parameters, formulas and running totals go into fields
-    ''' before areas, so field objects find them. Rows already inserted stay when a later step
-    ''' fails.
+    ''' table links are resolved by name. Parameters, formulas, running totals, group names and
+    ''' sorts go into fields before areas, so field objects find them. Rows already inserted stay
+    ''' when a later step fails.
     ''' </summary>
     Friend Sub generateOutput(ByVal masterReport As RMReport, ByVal rptName As String, ByVal dbOutputPath As String, ByVal reportFileName As String, Optional ByVal existingCon As Connection = Nothing)
         If log.IsDebugEnabled() Then log.Debug("Generating DB for report: " & rptName)
@@ -255,6 +256,12 @@ Public Class databaseWriter : Inherits ReportWriter
             End If
             If fillRunningTotalFieldsData(masterReport.RunningTotalFields) <> 0 Then
                 Throw New Exception("Error updating RunningTotalFields table in database")
+            End If
+            If fillGroupNameFieldsData(masterReport.Groups) <> 0 Then
+                Throw New Exception("Error updating GroupNameFields table in database")
+            End If
+            If fillSortFields(masterReport) <> 0 Then
+                Throw New Exception("Error updating SortFields table in database")
             End If
             If fillAreasData(masterReport.Areas) <> 0 Then
                 Throw New Exception("Error updating Areas table in database")
@@ -381,11 +388,11 @@ Public Class databaseWriter : Inherits ReportWriter
         Return returnval
     End Function
     ''' <summary>
-    ''' Returns the text after the last backslash, e.g. "C:\Reports\Sales.rpt" gives
-    ''' "Sales.rpt". With no backslash, InStrRev returns 0 and the whole string comes back.
+    ''' Returns the text after the last backslash or slash, e.g. "C:\Reports\Sales.rpt" gives
+    ''' "Sales.rpt". With neither, InStrRev returns 0 and the whole string comes back.
     ''' </summary>
     Private Function getReportName(ByVal reportFileName As String) As String
-        getReportName = Mid(reportFileName, InStrRev(reportFileName, "\") + 1)
+        getReportName = Mid(reportFileName, InStrRev(Replace(reportFileName, "/", "\"), "\") + 1)
 
     End Function
     Private Function fillReportStatsData(ByVal reportStats As RMStatistics) As Integer
@@ -926,12 +933,12 @@ Public Class databaseWriter : Inherits ReportWriter
         'Write the group details first
         For counter = 0 To rmrpt.Groups.Count - 1
 
-            sortfield = rmrpt.Groups.Item(counter).field
+            thisfield = rmrpt.Groups.Item(counter).field
 
             sqlstr = "insert into SortFields (report_id, field_id, sortDirection) values (" _
                 & report_id & ", " _
-                & getFieldId(sortfield.name, report_id, sortfield.kind) & ", " _
-                & formatString(sortfield.Direction) & ")"
+                & getFieldId(thisfield.name, report_id, thisfield.kind) & ", " _
+                & formatString(rmrpt.Groups.Item(counter).sortDirection) & ")"
             rmCmd.CommandText = sqlstr
             rmCmd.Execute(, , CommandTypeEnum.adCmdText)
 
@@ -1308,12 +1315,32 @@ Public Class databaseWriter : Inherits ReportWriter
         fillObjectPosition(reportId, reportObjectId, boxObject.position)
 
     End Function
+    ''' <summary>
+    ''' DatabaseField_Id is the DatabaseFields row of the field shown, found by name as getFieldId
+    ''' finds it. An object that shows no database field of the report gets no BlobObjects row,
+    ''' since that column must name one.
+    ''' </summary>
     Private Function fillBlobObject(ByVal reportId As Long, ByVal reportObjectId As Long, ByVal blobObject As RMBlobObject) As Integer
 
         If log.IsDebugEnabled Then log.Debug("Writing blobobjects data")
         Dim returnval As Integer
+        Dim databaseFieldId As Long
 
-
+        databaseFieldId = getDatabaseFieldId(currentReport.getField(blobObject.DataSourceName).name, reportId)
+        If databaseFieldId <> -1 Then
+            executeWithParameters("insert into BlobObjects (Report_Id, ReportObject_Id, Name, " _
+            & "BottomCropping, LeftCropping, TopCropping, RightCropping, XScaling, YScaling, " _
+            & "Kind, DatabaseField_Id) values (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)", _
+            reportId, reportObjectId, blobObject.name, _
+            blobObject.PictureFormat.BottomCropping, blobObject.PictureFormat.LeftCropping, _
+            blobObject.PictureFormat.TopCropping, blobObject.PictureFormat.RightCropping, _
+            blobObject.XScaling, blobObject.YScaling, blobObject.kind, databaseFieldId)
+        End If
+        fillObjectPosition(reportId, reportObjectId, blobObject.position)
+        fillBorderFormatting(reportId, reportObjectId, blobObject.border)
+        fillCommonFormatting(reportId, reportObjectId, blobObject.objectFormat)
+        fillConditionFormulasForObj(reportId, reportObjectId, blobObject.ConditionalFormulas)
+        fillHyperlinkFormatting(reportId, reportObjectId, blobObject.linkedURI)
     End Function
     Private Function fillFieldObject(ByVal reportId As Long, ByVal reportObjectId As Long, ByVal fieldObject As RMFieldObject) As Integer
 
@@ -1367,6 +1394,16 @@ Public Class databaseWriter : Inherits ReportWriter
 
         If log.IsDebugEnabled Then log.Debug("Writing crosstabobjects data for " & crossTabObject.name)
         Dim returnval As Integer
+        ' The object model keeps no crosstab settings, so the colours are empty and the flags 0.
+        executeWithParameters("insert into CrossTabObjects (Report_Id, ReportObject_Id, Name, " _
+        & "ColumnGrandTotalColor, EnableKeepColumnsTogether, EnableRepeatRowLabels, EnableShowCellMargins, " _
+        & "EnableShowGrid, EnableSuppressColumnGrandTotals, EnableSuppressEmptyCols, EnableSuppressEmptyRows, " _
+        & "EnableSuppressRowGrandTotals, Kind, RowGrandTotalColor) values (?, ?, ?, '', 0, 0, 0, 0, 0, 0, 0, 0, ?, '')", _
+        reportId, reportObjectId, crossTabObject.name, crossTabObject.kind)
+        fillObjectPosition(reportId, reportObjectId, crossTabObject.position)
+        fillBorderFormatting(reportId, reportObjectId, crossTabObject.border)
+        fillCommonFormatting(reportId, reportObjectId, crossTabObject.objectFormat)
+        fillConditionFormulasForObj(reportId, reportObjectId, crossTabObject.ConditionalFormulas)
     End Function
     Public Function fillCrossTabGroups(ByVal reportId As Long, ByVal reportObjectId As Long, ByVal groupType As String, ByVal crossTabGroups As RMCrosstabObject) As Integer
 
@@ -1455,9 +1492,9 @@ Public Class databaseWriter : Inherits ReportWriter
     End Function
     ''' <summary>
     ''' Option Compare Text makes these Select Case matches case-insensitive, so "text" matches
-    ''' "Text". Each call converts RMRptObject to the concrete type at run time, so an object
-    ''' whose kind does not fit its class raises InvalidCastException. Graph and unknown kinds
-    ''' get no detail rows.
+    ''' "Text". The kinds are LookupHelper.getRptObjectType's. Each call converts RMRptObject to
+    ''' the concrete type at run time, so an object whose kind does not fit its class raises
+    ''' InvalidCastException. Chart and unknown kinds get no detail rows.
     ''' </summary>
     Public Function fillReportObjectDetails(ByVal reportId As Long, ByVal reportObjectId As Long, ByVal reportObject As RMRptObject) As Integer
 
@@ -1474,13 +1511,13 @@ Public Class databaseWriter : Inherits ReportWriter
                 fillBoxObject(reportId, reportObjectId, reportObject)
             Case ("SubReport")
                 fillSubreportObject(reportId, reportObjectId, reportObject)
-            Case ("Blob")
+            Case ("Blob Field")
                 fillBlobObject(reportId, reportObjectId, reportObject)
-            Case ("Graph")
+            Case ("Chart")
 
             Case ("Picture")
                 fillPictureObject(reportId, reportObjectId, reportObject)
-            Case ("Olap")
+            Case ("Olap Grid")
                 fillOlapObject(reportId, reportObjectId, reportObject)
             Case ("Map")
                 fillMapObject(reportId, reportObjectId, reportObject)
@@ -1951,6 +1988,20 @@ Public Class databaseWriter : Inherits ReportWriter
     Private Function formatString(ByVal sqlString As String) As String
         formatString = "'" & Replace(sqlString, "'", "''") & "'"
     End Function
+    ''' <summary>
+    ''' Runs sql with its ? marks bound in order to values (text, doubles, whole numbers), on a
+    ''' command of its own, because parameters appended to a command stay bound to it.
+    ''' </summary>
+    Private Sub executeWithParameters(ByVal sql As String, ByVal ParamArray values() As Object)
+        Dim paramCmd As Command = New CommandClass
+        paramCmd.ActiveConnection = rmCon
+        paramCmd.CommandText = sql
+        For Each value As Object In values
+            Dim type As DataTypeEnum = If(TypeOf value Is String, DataTypeEnum.adVarWChar, If(TypeOf value Is Double, DataTypeEnum.adDouble, DataTypeEnum.adInteger))
+            paramCmd.Parameters.Append(paramCmd.CreateParameter(, type, ParameterDirectionEnum.adParamInput, Math.Max(Len(CStr(value)), 1), value))
+        Next
+        paramCmd.Execute(, , CommandTypeEnum.adCmdText)
+    End Sub
 
 
     ''' <summary>

@@ -14,6 +14,8 @@ Namespace ADODB
     End Enum
 
     Public Enum DataTypeEnum
+        adInteger = 3
+        adDouble = 5
         adVarWChar = 202
     End Enum
 

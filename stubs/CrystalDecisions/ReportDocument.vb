@@ -105,7 +105,8 @@
 '   <ConditionFormulas><Formula Type>formula</Formula></ConditionFormulas>, Type being the
 '   formula's number in that format, as the object model asks for it.
 '   The engine's view: a table is named by its alias, located at its Name, and its database is
-'   its connection's ServerName.
+'   its connection's ServerName. The viewer control reads a table's records from the database
+'   file the program sets as its Location.
 '   <Subreport Name>   a subreport: the children of a <Report>, and its links
 '     <SubreportLink MainReportFieldName SubreportFieldName LinkedParameterName/></Subreport>
 ' </Report>
@@ -463,6 +464,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
 
     Public Class SortField
         Public Property Field As FieldDefinition
+        Friend Descending As Boolean
     End Class
 
     Public Class SortFields
@@ -478,7 +480,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
             Dim fields = document.DataDefController.DataDefinition
             RunningTotalFields = New RunningTotalFieldDefinitions().AddAll(From e In document.Element.Elements("RunningTotalField") Select New RunningTotalFieldDefinition(e))
             ParameterFields = New ParameterFieldDefinitions().AddAll(From f In fields.ParameterFields.Items Select New ParameterFieldDefinition(f))
-            SortFields = New SortFields().AddAll(From s In fields.Sorts.Items Select New SortField With {.Field = New FieldDefinition(s.SortField)})
+            SortFields = New SortFields().AddAll(From s In fields.Sorts.Items Select New SortField With {.Field = New FieldDefinition(s.SortField), .Descending = s.Direction = CrSortDirectionEnum.crDescendingOrder})
         End Sub
     End Class
 
@@ -492,16 +494,21 @@ Namespace CrystalDecisions.CrystalReports.Engine
         End Property
     End Class
 
-    ''' <summary>A table as the engine shows it: named by its alias, located at its database table.</summary>
+    ''' <summary>
+    ''' A table as the engine shows it: named by its alias, located at its database table until the
+    ''' program points its Location at a database file, which the viewer then reads it from.
+    ''' </summary>
     Public Class Table
         Public ReadOnly Property Name As String
         Public Property Location As String
         Public ReadOnly Property LogOnInfo As New TableLogOnInfo
         Public ReadOnly Property Fields As DatabaseFieldDefinitions
+        Friend ReadOnly DatabaseTable As String
 
         Friend Sub New(ByVal table As ReportAppServer.DataDefModel.Table)
             Name = table.Alias
             Location = table.Name
+            DatabaseTable = table.Name
             LogOnInfo.ConnectionInfo.DatabaseName = table.ConnectionInfo.ServerName
             Fields = New DatabaseFieldDefinitions().AddAll(From f In table.DataFields.Items Select New FieldDefinition(f))
         End Sub
@@ -577,10 +584,75 @@ End Namespace
 
 Namespace CrystalDecisions.Windows.Forms
 
-    ''' <summary>The report viewer control; it shows the report set as its source.</summary>
+    ''' <summary>
+    ''' The report viewer control. It shows the report set as its source in a grid that fills it: a
+    ''' column for each database field the report's field objects show, and a row for each record
+    ''' its tables give from the database at the first table's Location (read through the ADODB
+    ''' stand-in), the tables joined in link order from the first (JoinType 1 left outer, else
+    ''' inner) and the records ordered by its sort fields. A record selection formula is not
+    ''' applied.
+    ''' </summary>
     Public Class CrystalReportViewer
         Inherits Global.System.Windows.Forms.Control
+        Private ReadOnly grid As New Global.System.Windows.Forms.DataGridView With {.Dock = Global.System.Windows.Forms.DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False}
+        Private shown As Object
+
+        Public Sub New()
+            Controls.Add(grid)
+        End Sub
+
         Public Property ReportSource As Object
+            Get
+                Return shown
+            End Get
+            Set(ByVal value As Object)
+                shown = value
+                grid.Columns.Clear()
+                If TypeOf value Is CrystalReports.Engine.ReportDocument Then ShowRecords(value)
+            End Set
+        End Property
+
+        Private Sub ShowRecords(ByVal report As CrystalReports.Engine.ReportDocument)
+            Dim tables = report.Database.Tables
+            Dim fields = report.ReportClientDocument.DataDefController.DataDefinition.ResultFields.Items.Where(Function(f) f.Kind = CrFieldKindEnum.crFieldKindDBField).ToList()
+            Dim sql = "SELECT " & String.Join(", ", fields.Select(Function(f) Column(f.FormulaForm))) & " FROM " & Source(tables(0))
+            For Each link As ISCRTableLink In report.ReportClientDocument.DatabaseController.Database.TableLinks
+                sql &= If(link.JoinType = 1, " LEFT JOIN ", " JOIN ") & Source(tables.Item(link.TargetTableAlias)) & " ON " &
+                    String.Join(" AND ", link.SourceFieldNames.Items.Select(Function(f, i) Quote(link.SourceTableAlias) & "." & Quote(f) & " = " & Quote(link.TargetTableAlias) & "." & Quote(link.TargetFieldNames(i))))
+            Next
+            If report.DataDefinition.SortFields.Count > 0 Then
+                sql &= " ORDER BY " & String.Join(", ", From s As CrystalReports.Engine.SortField In report.DataDefinition.SortFields Select Column(s.Field.FormulaName) & If(s.Descending, " DESC", ""))
+            End If
+
+            Dim connection As New ADODB.Connection
+            connection.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & tables(0).Location)
+            Try
+                Dim records = New ADODB.Command With {.ActiveConnection = connection, .CommandText = sql}.Execute()
+                For Each f In fields
+                    grid.Columns.Add(f.FormulaForm, f.HeadingText)
+                Next
+                Do Until records.EOF
+                    grid.Rows.Add(Enumerable.Range(0, fields.Count).Select(Function(i) records.Fields(i).Value).ToArray())
+                    records.MoveNext()
+                Loop
+            Finally
+                connection.Close()
+            End Try
+        End Sub
+
+        Private Shared Function Source(ByVal table As CrystalReports.Engine.Table) As String
+            Return Quote(table.DatabaseTable) & " AS " & Quote(table.Name)
+        End Function
+
+        ''' <summary>A database field's column, from its formula form {Alias.Name}.</summary>
+        Private Shared Function Column(ByVal formulaForm As String) As String
+            Dim name = formulaForm.Trim("{"c, "}"c)
+            Return Quote(name.Substring(0, name.IndexOf("."))) & "." & Quote(name.Substring(name.IndexOf(".") + 1))
+        End Function
+
+        Private Shared Function Quote(ByVal name As String) As String
+            Return """" & name.Replace("""", """""") & """"
+        End Function
     End Class
 
 End Namespace
