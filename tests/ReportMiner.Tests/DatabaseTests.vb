@@ -106,9 +106,6 @@ Public Class DatabaseTests
             owners.btnDelete.PerformClick()
             Assert.Equal({"Robert"}, Query("select Name from ReportOwner"))
             owners.Close()
-            ' Takes the closed windows, the "Report Miner" box among them, off the display, where the
-            ' start test looks for a box by that title.
-            Application.DoEvents()
         End Using
     End Sub
 

@@ -16,25 +16,42 @@ Public Class StartTests
         Return Path.Combine(Path.GetDirectoryName(source), "..", "..", "004_ReportMiner", "src", "bin", "Debug", "net48", "ReportMiner5.exe")
     End Function
 
-    ' Waits for the message box with this title on the display, and answers it with Enter.
-    Private Shared Sub Answer(ByVal title As String)
-        Dim xdotool = Process.Start("timeout", "30 xdotool search --sync --onlyvisible --name ""^" & title & "$"" windowfocus --sync %1 key Return")
-        xdotool.WaitForExit()
-        Assert.Equal(0, xdotool.ExitCode)
+    ' Waits for the message box with this title on the display, then answers it with Enter until
+    ' it is gone (a key pressed while the box is still being shown can be lost).
+    Private Shared Sub Answer(ByVal display As String, ByVal title As String)
+        Assert.Equal(0, Xdotool(display, "search --sync --onlyvisible --name ""^" & title & "$"""))
+        For i = 1 To 20
+            If Xdotool(display, "search --onlyvisible --name ""^" & title & "$"" windowfocus --sync %1 key Return") <> 0 Then Return
+            Threading.Thread.Sleep(500)
+        Next
     End Sub
+
+    Private Shared Function Xdotool(ByVal display As String, ByVal arguments As String) As Integer
+        Dim command As New ProcessStartInfo("timeout", "60 xdotool " & arguments) With {.UseShellExecute = False}
+        command.EnvironmentVariables("DISPLAY") = display
+        Using search = Process.Start(command)
+            search.WaitForExit()
+            Return search.ExitCode
+        End Using
+    End Function
 
     <Fact>
     Public Sub StartedTheProgramWritesItsDefaultsThenEndsAtTheLicenceCheck()
         Dim data = NewFolder()
-        Dim exe = BuiltProgram()
-        Dim start As New ProcessStartInfo("mono", """" & exe & """") With {.UseShellExecute = False}
-        start.EnvironmentVariables("PROGRAMDATA") = data
-        start.EnvironmentVariables("HOME") = data
-        Using program = Process.Start(start)
-            ' The first-run box asks for the paths to be reviewed; the licence box ends the program.
-            Answer("ReportMiner5")
-            Answer("Report Miner")
-            Assert.True(program.WaitForExit(30000))
+        ' The program gets a display of its own, where only its windows are.
+        Using screen = Process.Start(New ProcessStartInfo("Xvfb", "-displayfd 1 -screen 0 1024x768x24") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim display = ":" & screen.StandardOutput.ReadLine()
+            Dim start As New ProcessStartInfo("mono", """" & BuiltProgram() & """") With {.UseShellExecute = False}
+            start.EnvironmentVariables("PROGRAMDATA") = data
+            start.EnvironmentVariables("HOME") = data
+            start.EnvironmentVariables("DISPLAY") = display
+            Using program = Process.Start(start)
+                ' The first-run box asks for the paths to be reviewed; the licence box ends the program.
+                Answer(display, "ReportMiner5")
+                Answer(display, "Report Miner")
+                Assert.True(program.WaitForExit(60000))
+            End Using
+            screen.Kill()
         End Using
         Dim settings = File.ReadAllText(Path.Combine(data, "ReportMiner", "RMConfig.XML"))
         Assert.Contains("<OutputTemplate>Classic</OutputTemplate>", settings)
