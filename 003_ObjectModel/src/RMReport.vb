@@ -61,6 +61,7 @@ Public Class RMReport
         End With
 
         setTitle(subReportName)
+        _name = subReportName
 
         ' Copies only page width and orientation from the parent's options, because a subreport
         ' has no print output controller of its own.

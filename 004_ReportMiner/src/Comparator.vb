@@ -50,27 +50,8 @@ Public Class Comparator
                 Return compareRunningTotals(item1, item2)
             Case "sections"
                 Return compareSections(item1, item2)
-            Case "Text Object"
-                Return compareReportObjects(item1, item2)
-            Case "Field Object"
-                Return compareReportObjects(item1, item2)
-            Case "CrossTab Object"
-                Return compareReportObjects(item1, item2)
-            Case "Line Object"
-                Return compareReportObjects(item1, item2)
-            Case "Box Object"
-                Return compareReportObjects(item1, item2)
-            Case "Subreport Object"
-                Return compareReportObjects(item1, item2)
-            Case "BlobField Object"
-                Return compareReportObjects(item1, item2)
-            Case "Graph Object"
-                Return compareReportObjects(item1, item2)
-            Case "Ole Object"
-                Return compareReportObjects(item1, item2)
-            Case "OLAP Grid Object"
-                Return compareReportObjects(item1, item2)
-            Case "Map Object"
+            Case "Text", "Field", "Field Heading", "Crosstab", "Line", "Box", "Subreport", "Blob Field", "Chart", "Picture", "Olap Grid", "Map"
+                ' The kinds Diff stores for report objects, as LookupHelper.getRptObjectType names them.
                 Return compareReportObjects(item1, item2)
 
         End Select
@@ -318,12 +299,12 @@ Public Class Comparator
         Dim area1 As RMArea = CType(item1.rmObject, RMArea)
         Dim area2 As RMArea = CType(item2.rmObject, RMArea)
 
-        ' A text of a single space on either side is never a match, even when both are " ". This
-        ' check must stay ahead of the equality test.
-        If (item1.rmObjectText = " ") Or (item2.rmObjectText = " ") Then
-            Return CompareResultsEnum.NO_MATCH
-        ElseIf item1.rmObjectText = item2.rmObjectText Then
+        ' Two blank spacers (" ", with no area) match each other; a spacer never matches an area,
+        ' so this check must stay ahead of the name test.
+        If item1.rmObjectText = item2.rmObjectText Then
             Return CompareResultsEnum.EXACT_MATCH
+        ElseIf (item1.rmObjectText = " ") Or (item2.rmObjectText = " ") Then
+            Return CompareResultsEnum.NO_MATCH
         ElseIf area1.name = area2.name Then
             Return CompareResultsEnum.PARTIAL_MATCH
         Else

@@ -893,14 +893,14 @@ Public Class Diff
     End Sub
 
     ''' <summary>
-    ''' 0 returns the master report itself; other numbers index its SubReports collection.
+    ''' 0 returns the master report itself; n from 1 returns its nth subreport, SubReports(n - 1).
     ''' </summary>
     Public Function getSubReport(ByVal masterReport As RMReport, ByVal subReportNum As Integer, ByVal diffformI As DiffForm) As RMReport
 
         If subReportNum = 0 Then
             getSubReport = masterReport
         Else
-            getSubReport = masterReport.SubReports(subReportNum)
+            getSubReport = masterReport.SubReports(subReportNum - 1)
         End If
 
     End Function
@@ -1082,7 +1082,9 @@ Public Class Diff
                 Next
 
             Case "groupSelectionFormula"
-                condition1 = objects
+                ' objects is the group's RMGroupFilter, or Nothing; its text is its specified-order
+                ' filters, one line each.
+                If objects IsNot Nothing Then condition1 = Join(objects.filters.ToArray(), vbCrLf)
 
                 diffArray.Add("", rptNum, diffState.diffNA, -1, collType, condition1)
 
@@ -1970,7 +1972,7 @@ err_getDiffItem:
             sr2Sections = makeDiffObjectArray(sr2Name, "caption", 2, diffFormI)
 
             log.Debug(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString & " - compare reports:" & sr1Name & " versus " & sr2Name & "")
-            If sr1Sections(1).rmObjectText <> "" Or sr2Sections(1).rmObjectText <> "" Then
+            If sr1Sections(0).rmObjectText <> "" Or sr2Sections(0).rmObjectText <> "" Then
                 compareDiffArrays(sr1Sections, sr2Sections, diffFormI)
             End If
         End If

@@ -44,9 +44,9 @@ Public Class DiffForm
         Me.grd2.Columns("File1Line").Visible = False
         Me.grd2diff.Columns("File1Line").Visible = False
         ' formLoaded must be True before ResizeGrids runs, or ResizeGrids exits without sizing
-        ' anything.
+        ' anything. The grids are first sized once the form shows: Mono lays out the split panels
+        ' of a form not yet shown at width 0.
         Me.formLoaded = True
-        Me.ResizeGrids()
     End Sub
 
     ''' <summary>
@@ -128,10 +128,10 @@ Public Class DiffForm
 
     Private Sub btnPrev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrev.Click
         If Me.pnlCombined.Visible = False Then
-            ' Split view scans grd1 upward from its top visible row, then moves grd2 to the same
+            ' Split view scans grd1 upward from its current row, then moves grd2 to the same
             ' row index only when grd2 has that many rows, so both grids are treated as aligned by
             ' row index.
-            Dim cnt1 As Integer = Me.grd1.FirstDisplayedCell.RowIndex
+            Dim cnt1 As Integer = Me.grd1.CurrentCell.RowIndex
             Dim cnt2 As Integer = 0
             For cnt0 As Integer = cnt1 - 1 To cnt2 Step -1
                 ' Rows whose first cell (LineDiffID) equals Chr(133) are the stops for Prev and
@@ -173,10 +173,11 @@ Public Class DiffForm
         Try
             If Me.pnlCombined.Visible = False Then
 
-                Dim cnt1 As Integer = Me.grd1.FirstDisplayedCell.RowIndex
+                Dim cnt1 As Integer = Me.grd1.CurrentCell.RowIndex
                 Dim cnt2 As Integer = Me.grd1.RowCount
-                ' The scan runs from the row after the top visible row to RowCount - 2. For
-                ' example, with 10 rows and row 3 on top, rows 4 to 8 are checked.
+                ' The scan runs from the row after the current row to RowCount - 2. For
+                ' example, with 10 rows and row 3 current, rows 4 to 8 are checked. The current
+                ' row, not the top visible one: Mono's FirstDisplayedCell stays Nothing until set.
                 For cnt0 As Integer = cnt1 + 1 To cnt2 - 2
                     If Me.grd1.Rows(cnt0).Cells(0).Value = Chr(133) Then
                         Me.grd1.CurrentCell = Me.grd1.Rows(cnt0).Cells(0)
@@ -190,10 +191,10 @@ Public Class DiffForm
                 Next
 
             Else
-                Dim cnt1 As Integer = Me.grdDiff.FirstDisplayedCell.RowIndex
+                Dim cnt1 As Integer = Me.grdDiff.CurrentCell.RowIndex
                 Dim cnt2 As Integer = Me.grdDiff.RowCount
                 ' Combined view searches only grdDiff, whichever of grdDiff and grdCombinedDiff is
-                ' visible. The scan starts two rows below the top visible row, and every scanned
+                ' visible. The scan starts two rows below the current row, and every scanned
                 ' row is left selected.
                 For cnt0 As Integer = cnt1 + 2 To cnt2 - 2
                     Me.grdDiff.Rows(cnt0).Selected = True
