@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports System.Runtime.CompilerServices
 Imports System.Runtime.Serialization
 Imports System.Windows.Forms
 Imports ReportMiner
@@ -12,7 +11,7 @@ Imports Xunit
 ''' Reports menu shows over that database.
 ''' </summary>
 Public Class DatabaseTests
-    Private ReadOnly output As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName & "/"
+    Private ReadOnly output As String = NewFolder() & "/"
 
     Public Sub New()
         RMConfig.DBPath = output
@@ -25,10 +24,6 @@ Public Class DatabaseTests
         Dim shell = Path.Combine(Application.StartupPath, "new_db_shell.mdb")
         If Not File.Exists(shell) Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "new_db_shell.mdb"), shell)
     End Sub
-
-    Private Shared Function DataFile(ByVal name As String, <CallerFilePath> Optional ByVal source As String = "") As String
-        Return Path.GetFullPath(Path.Combine(Path.GetDirectoryName(source), "..", "data", name))
-    End Function
 
     Private Shared Sub Process(ParamArray files() As String)
         Dim grid As New ExtractGrid
@@ -127,7 +122,7 @@ Public Class DatabaseTests
     <Fact>
     Public Sub ReportListAndReportTableCrossReferenceShowTheReportsInTheOrderAsked()
         Process("Orders.rpt", "Catalog.rpt")
-        Dim data = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim data = NewFolder()
         Directory.CreateDirectory(Path.Combine(data, "ReportMiner", "Reports"))
         For Each definition In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Reports"))
             File.Copy(definition, Path.Combine(data, "ReportMiner", "Reports", Path.GetFileName(definition)))

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Runtime.CompilerServices
 Imports System.Windows.Forms
 Imports ReportMiner
 Imports ReportMinerGrid
@@ -13,10 +12,6 @@ Public Class DiffTests
     Implements IDisposable
 
     Private Shared ReadOnly Marker As String = Chr(133)
-
-    Private Shared Function DataFile(ByVal name As String, <CallerFilePath> Optional ByVal source As String = "") As String
-        Return Path.Combine(Path.GetDirectoryName(source), "..", "data", name)
-    End Function
 
     ' Compares the two files with every section switched on, as the settings' defaults have it,
     ' and returns the Diff window it shows; no message box may come up on the way.

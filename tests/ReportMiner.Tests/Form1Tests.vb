@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Runtime.CompilerServices
 Imports System.Windows.Forms
 Imports ReportMiner
 Imports Xunit
@@ -14,17 +13,13 @@ Public Class Form1Tests
     Private ReadOnly form As New Form1
 
     Public Sub New()
-        Dim served = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim served = NewFolder()
         For Each name In {"Orders.rpt", "Customers.rpt"}
             File.Copy(DataFile(name), Path.Combine(served, name))
         Next
         Environment.SetEnvironmentVariable("CMS_REPORT_FOLDER", served)
         form.Show()
     End Sub
-
-    Private Shared Function DataFile(ByVal name As String, <CallerFilePath> Optional ByVal source As String = "") As String
-        Return Path.Combine(Path.GetDirectoryName(source), "..", "data", name)
-    End Function
 
     Private Function Control(ByVal name As String) As Control
         Return form.Controls.Find(name, True).Single()

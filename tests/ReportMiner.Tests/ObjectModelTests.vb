@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Runtime.CompilerServices
 Imports ObjectModel
 Imports Xunit
 
@@ -8,10 +7,6 @@ Imports Xunit
 ''' New RMReport(file, isDemo, isRegistered, showSQL, promptForParameters).
 ''' </summary>
 Public Class ObjectModelTests
-
-    Private Shared Function DataFile(ByVal name As String, <CallerFilePath> Optional ByVal source As String = "") As String
-        Return Path.Combine(Path.GetDirectoryName(source), "..", "data", name)
-    End Function
 
     Private Shared Function Orders(Optional ByVal isDemo As Boolean = False) As RMReport
         Return New RMReport(DataFile("Orders.rpt"), isDemo, False, False, False)

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Runtime.CompilerServices
 Imports ReportMiner
 Imports ReportMinerGrid
 Imports Xunit
@@ -9,7 +8,7 @@ Imports Xunit
 ''' writers the settings switch on.
 ''' </summary>
 Public Class ProcessTests
-    Private ReadOnly output As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName & "/"
+    Private ReadOnly output As String = NewFolder() & "/"
 
     Public Sub New()
         RMConfig.DocPath = output
@@ -19,10 +18,6 @@ Public Class ProcessTests
         RMConfig.UpdateDB = 0
         RMConfig.OutputTemplate = "Classic"
     End Sub
-
-    Private Shared Function DataFile(ByVal name As String, <CallerFilePath> Optional ByVal source As String = "") As String
-        Return Path.GetFullPath(Path.Combine(Path.GetDirectoryName(source), "..", "data", name))
-    End Function
 
     Private Shared Function Process(ParamArray files() As String) As List(Of GridRow)
         Dim grid As New ExtractGrid

@@ -8,10 +8,6 @@ Imports Xunit
 ''' </summary>
 Public Class StartTests
 
-    Private Shared Function NewFolder() As String
-        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
-    End Function
-
     Private Shared Function BuiltProgram(<CallerFilePath> Optional ByVal source As String = "") As String
         Return Path.Combine(Path.GetDirectoryName(source), "..", "..", "004_ReportMiner", "src", "bin", "Debug", "net48", "ReportMiner5.exe")
     End Function
