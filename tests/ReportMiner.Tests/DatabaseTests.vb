@@ -102,6 +102,12 @@ Public Class DatabaseTests
             Assert.Equal({"Robert"}, Query("select Name from ReportOwner"))
             owners.Close()
         End Using
+        ' The settings dialog offers the database's owners and shows the current one.
+        Using settings As New RMSettings
+            settings.Show()
+            Assert.Equal({"Robert"}, settings.cboReportOwner.Items.Cast(Of String))
+            Assert.Equal("Robert", settings.cboReportOwner.Text)
+        End Using
     End Sub
 
     ''' <summary>Opens a report of the Reports menu through its handler, and returns the rows shown.</summary>
