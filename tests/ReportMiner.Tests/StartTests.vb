@@ -23,7 +23,7 @@ Public Class StartTests
     End Sub
 
     Private Shared Function Xdotool(ByVal display As String, ByVal arguments As String) As Integer
-        Dim command As New ProcessStartInfo("timeout", "60 xdotool " & arguments) With {.UseShellExecute = False}
+        Dim command As New ProcessStartInfo("timeout", "60 xdotool " & arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True}
         command.EnvironmentVariables("DISPLAY") = display
         Using search = Process.Start(command)
             search.WaitForExit()
