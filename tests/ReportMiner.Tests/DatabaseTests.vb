@@ -3,7 +3,6 @@ Imports System.Reflection
 Imports System.Runtime.Serialization
 Imports System.Windows.Forms
 Imports ReportMiner
-Imports ReportMinerGrid
 Imports Xunit
 
 ''' <summary>
@@ -25,15 +24,6 @@ Public Class DatabaseTests
         If Not File.Exists(shell) Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "new_db_shell.mdb"), shell)
     End Sub
 
-    Private Shared Sub Process(ParamArray files() As String)
-        Dim grid As New ExtractGrid
-        grid.addReports(files.Select(Function(f) DataFile(f)).ToArray())
-        Using boxes As New MessageBoxes
-            Extract.extract(grid.rows)
-            Assert.Empty(boxes.Texts)
-        End Using
-    End Sub
-
     ''' <summary>The first column of each row the query gives, read as the program reads it.</summary>
     Private Shared Function Query(ByVal sql As String) As List(Of String)
         Dim connection As New ADODB.Connection
@@ -50,9 +40,9 @@ Public Class DatabaseTests
 
     <Fact>
     Public Sub ReportWrittenAgainReplacesItsRows()
-        Process("Catalog.rpt")
+        ProcessReports("Catalog.rpt")
         Dim objects = Query("select count(*) from ReportObjects")
-        Process("Catalog.rpt")
+        ProcessReports("Catalog.rpt")
         Assert.Equal({"5.2.4"}, Query("select ControlValue from RMDBControl"))
         Assert.Equal({"Catalog.rpt"}, Query("select ReportName from Reports"))
         Dim report = Query("select Report_Id from Reports").Single()
@@ -63,7 +53,7 @@ Public Class DatabaseTests
 
     <Fact>
     Public Sub BlobCrosstabOlapGroupAndSortRowsAreWritten()
-        Process("Catalog.rpt")
+        ProcessReports("Catalog.rpt")
         Assert.Equal({"Picture"}, Query("select f.Name from BlobObjects b, DatabaseFields f where f.Report_Id = b.Report_Id and f.Field_Id = b.DatabaseField_Id"))
         Assert.Equal({"CrossTab1"}, Query("select Name from CrossTabObjects"))
         Assert.Equal({"OlapGrid1"}, Query("select Name from OlapGridObjects"))
@@ -94,7 +84,7 @@ Public Class DatabaseTests
             owners.btnSave.PerformClick()
             Assert.Equal("Robert", RMConfig.ReportOwner)
             Assert.Equal({"1 Ann", "2 Robert"}, Query("select ReportOwner_Id || ' ' || Name from ReportOwner"))
-            Process("Catalog.rpt")
+            ProcessReports("Catalog.rpt")
             Assert.Equal({"2"}, Query("select ReportOwner_Id from Reports"))
 
             owners.cboRptOwners.SelectedIndex = 0
@@ -127,7 +117,7 @@ Public Class DatabaseTests
 
     <Fact>
     Public Sub ReportListAndReportTableCrossReferenceShowTheReportsInTheOrderAsked()
-        Process("Orders.rpt", "Catalog.rpt")
+        ProcessReports("Orders.rpt", "Catalog.rpt")
         Dim data = NewFolder()
         Directory.CreateDirectory(Path.Combine(data, "ReportMiner", "Reports"))
         For Each definition In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Reports"))

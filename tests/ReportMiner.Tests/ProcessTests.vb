@@ -19,19 +19,9 @@ Public Class ProcessTests
         RMConfig.OutputTemplate = "Classic"
     End Sub
 
-    Private Shared Function Process(ParamArray files() As String) As List(Of GridRow)
-        Dim grid As New ExtractGrid
-        grid.addReports(files.Select(Function(f) DataFile(f)).ToArray())
-        Using boxes As New MessageBoxes
-            Extract.extract(grid.rows)
-            Assert.Empty(boxes.Texts)
-        End Using
-        Return grid.rows
-    End Function
-
     <Fact>
     Public Sub RmdFileDocumentsEachSelectedReport()
-        Dim rows = Process("Orders.rpt")
+        Dim rows = ProcessReports("Orders.rpt")
         Assert.Equal("Done", rows(0).status)
         Assert.Equal("Orders.rmd", rows(0).rmdOutputLink)
         Assert.Null(rows(0).wordOutputLink)
@@ -47,7 +37,7 @@ Public Class ProcessTests
     Public Sub WordDocumentHoldsHeadingsTablesContentsAndLayout()
         RMConfig.CreateRMDFile = 0
         RMConfig.CreateWordDoc = -1
-        Dim row = Process("Orders.rpt").Single()
+        Dim row = ProcessReports("Orders.rpt").Single()
         Assert.Equal("Done", row.status)
         Assert.Equal("Orders.doc", row.wordOutputLink)
         Assert.Null(row.rmdOutputLink)
