@@ -143,37 +143,37 @@ Public Class Diff
         ' *** add blank lines
         With frmDiff.grdDiff
             .Rows.Add("", "", "")
-            .Rows.Add("", "", vbTab & "Comparison Complete")
+            .Rows.Add("", "", "", vbTab & "Comparison Complete")
             .Rows.Add("", "", "")
         End With
 
         With frmDiff.grd1
             .Rows.Add("", "", "")
-            .Rows.Add("", "", vbTab & "Comparison Complete")
+            .Rows.Add("", "", "", vbTab & "Comparison Complete")
             .Rows.Add("", "", "")
         End With
 
         With frmDiff.grd2
             .Rows.Add("", "", "")
-            .Rows.Add("", "", vbTab & "Comparison Complete")
+            .Rows.Add("", "", "", vbTab & "Comparison Complete")
             .Rows.Add("", "", "")
         End With
 
         With frmDiff.grdCombinedDiff
             .Rows.Add("", "", "")
-            .Rows.Add("", "", vbTab & "Comparison Complete")
+            .Rows.Add("", "", "", vbTab & "Comparison Complete")
             .Rows.Add("", "", "")
         End With
 
         With frmDiff.grd1Diff
             .Rows.Add("", "", "")
-            .Rows.Add("", "", vbTab & "Comparison Complete")
+            .Rows.Add("", "", "", vbTab & "Comparison Complete")
             .Rows.Add("", "", "")
         End With
 
         With frmDiff.grd2Diff
             .Rows.Add("", "", "")
-            .Rows.Add("", "", vbTab & "Comparison Complete")
+            .Rows.Add("", "", "", vbTab & "Comparison Complete")
             .Rows.Add("", "", "")
         End With
 
@@ -1439,7 +1439,8 @@ Public Class Diff
 
 
     ''' <summary>
-    ''' If neither report has groups, both lists stay Nothing and nothing is printed.
+    ''' If neither report has groups, both lists stay Nothing and nothing is printed; a report without
+    ''' groups is compared as one group without a filter.
     ''' </summary>
     Private Sub compareGroupSelection(ByVal rmSR1 As RMReport, ByVal rmSR2 As RMReport, ByVal DiffFormI As DiffForm)
         Dim i As Integer
@@ -1452,12 +1453,14 @@ Public Class Diff
             sr1Group = makeDiffObjectArray(rmSR1.Groups(i).groupFilter, "groupSelectionFormula", 1, DiffFormI)
         Next
 
-        For j = 0 To rmSR1.Groups.Count - 1
+        For j = 0 To rmSR2.Groups.Count - 1
             sr2Group = makeDiffObjectArray(rmSR2.Groups(j).groupFilter, "groupSelectionFormula", 2, DiffFormI)
         Next
 
         ' *** compare the arrays and write the difference
         If sr1Group IsNot Nothing Or sr2Group IsNot Nothing Then
+            If sr1Group Is Nothing Then sr1Group = makeDiffObjectArray(Nothing, "groupSelectionFormula", 1, DiffFormI)
+            If sr2Group Is Nothing Then sr2Group = makeDiffObjectArray(Nothing, "groupSelectionFormula", 2, DiffFormI)
 
             printCaptions("Group Selection Formula", sr1Group, sr2Group, 1, DiffFormI)
             compareDiffArrays(sr1Group, sr2Group, DiffFormI)

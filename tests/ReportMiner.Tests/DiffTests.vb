@@ -87,6 +87,15 @@ Public Class DiffTests
     End Sub
 
     <Fact>
+    Public Sub AReportWithAGroupComparesWithOneWithoutAndEveryGridEndsComparisonComplete()
+        Compare(DataFile("Customers.rpt"), DataFile("Catalog.rpt")).Close()
+        Dim form = Compare(DataFile("Catalog.rpt"), DataFile("Customers.rpt"))
+        For Each grid In {form.grdDiff, form.grd1, form.grd2, form.grdCombinedDiff, form.grd1Diff, form.grd2Diff}
+            Assert.Equal("Comparison Complete", grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) (CStr(r.Cells(3).Value) & "").Trim()).Last(Function(t) t <> ""))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub NextAndPreviousMoveToTheMarkedRows()
         Dim form = Compare(DataFile("Stock1.rpt"), DataFile("Stock2.rpt"))
         Dim marked = MarkedRows(form.grdDiff)
