@@ -21,7 +21,7 @@ Public Class DatabaseTests
         RMConfig.ReportOwner = ""
         ' The program copies its empty database from beside the running executable: here the runner.
         Dim shell = Path.Combine(Application.StartupPath, "new_db_shell.mdb")
-        If Not File.Exists(shell) Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "new_db_shell.mdb"), shell)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "new_db_shell.mdb"), shell, True)
     End Sub
 
     ''' <summary>The first column of each row the query gives, read as the program reads it.</summary>
@@ -116,7 +116,7 @@ Public Class DatabaseTests
     End Function
 
     <Fact>
-    Public Sub ReportListAndReportTableCrossReferenceShowTheReportsInTheOrderAsked()
+    Public Sub ReportListAndTableAndColumnCrossReferencesShowTheReportsInTheOrderAsked()
         ProcessReports("Orders.rpt", "Catalog.rpt")
         Dim data = NewFolder()
         Directory.CreateDirectory(Path.Combine(data, "ReportMiner", "Reports"))
@@ -132,5 +132,18 @@ Public Class DatabaseTests
                      Shown("ByReportToolStripMenuItem1_Click"))
         Assert.Equal({"Catalog.rpt Customer Customer", "Orders.rpt Customer Customer", "Orders.rpt Orders Orders", "Catalog.rpt Products Products"},
                      Shown("ByTableToolStripMenuItem_Click"))
+
+        ' Report-Column XRef: each report's columns and what uses them (its field, the record selection,
+        ' a formula), in the order of the sort keys; rows that differ only in their use may come in any order.
+        Dim columns = {"Catalog.rpt Products.Category Products.Category String Field", "Catalog.rpt Products.ProductID Products.ProductID Int [32 bit signed] Field",
+                       "Orders.rpt Customer.CustomerID Customer.CustomerID Int [32 bit signed] Field", "Orders.rpt Orders.Amount Orders.Amount Currency Field",
+                       "Orders.rpt Orders.Amount Orders.Amount Currency Formula", "Orders.rpt Orders.Amount Orders.Amount Currency Selection",
+                       "Orders.rpt Orders.OrderDate Orders.OrderDate Date Formula"}
+        Dim inOrder = Sub(expected As IEnumerable(Of String), rows As List(Of String))
+                          Assert.Equal(expected.OrderBy(Function(r) r), rows.OrderBy(Function(r) r))
+                          Assert.Equal(expected.Select(Function(r) r.Remove(r.LastIndexOf(" "))), rows.Select(Function(r) r.Remove(r.LastIndexOf(" "))))
+                      End Sub
+        inOrder(columns, Shown("ByReportToolStripMenuItem2_Click"))
+        inOrder(columns.Skip(2).Concat(columns.Take(2)), Shown("ByColumnToolStripMenuItem_Click"))
     End Sub
 End Class
