@@ -91,7 +91,7 @@ Public Class DiffTests
         Compare(DataFile("Customers.rpt"), DataFile("Catalog.rpt")).Close()
         Dim form = Compare(DataFile("Catalog.rpt"), DataFile("Customers.rpt"))
         For Each grid In {form.grdDiff, form.grd1, form.grd2, form.grdCombinedDiff, form.grd1Diff, form.grd2Diff}
-            Assert.Equal("Comparison Complete", grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) (CStr(r.Cells(3).Value) & "").Trim()).Last(Function(t) t <> ""))
+            Assert.Equal("Comparison Complete", Texts(grid, False).Last(Function(t) t <> ""))
         Next
     End Sub
 
