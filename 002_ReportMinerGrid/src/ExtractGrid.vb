@@ -41,9 +41,9 @@ Public Class ExtractGrid
         End If
 
         bindingRows.Add(aRptRow)
-        ' File names are Hashtable keys, so adding the same name twice throws ArgumentException.
-        ' By then the row has already been added to bindingRows.
-        rowLookup.Add(rptFileName, aRptRow)
+        ' File names are Hashtable keys; a name added again points its key at the newer row, so
+        ' every row still reaches all three collections.
+        rowLookup(rptFileName) = aRptRow
         gridRows.Add(aRptRow)
 
     End Sub
@@ -70,7 +70,7 @@ Public Class ExtractGrid
         End If
 
         bindingRows.Add(aRptRow)
-        rowLookup.Add(rptFileName, aRptRow)
+        rowLookup(rptFileName) = aRptRow
         gridRows.Add(aRptRow)
     End Sub
     'Returns the reports listed in the grid
@@ -175,7 +175,7 @@ Public Class GridRow
     Public Function isProcessing() As Boolean
         Return Not _reportProcessor Is Nothing
     End Function
-    'called by the row's processing thread before exiting
+    'called by Extract, on the grid's own thread, when the row's processing ends
     Public Sub doneProcessing(ByVal status As String)
         ' Clearing ShouldContinue alone is not enough, because the loop checks it only once every
         ' four updates, about 2 seconds. The interrupt wakes the sleeping thread. Its exception is
@@ -323,9 +323,13 @@ Public Class GridRow
 
             End While
         End Sub
-        'Tells the parent grid to update the gui
+        'Tells the parent grid to update the gui, on the thread that owns it once it has a window
         Private Sub refreshParentGrid()
-            _parentGrid.Refresh()
+            If _parentGrid.InvokeRequired Then
+                _parentGrid.BeginInvoke(New System.Windows.Forms.MethodInvoker(AddressOf _parentGrid.Refresh))
+            Else
+                _parentGrid.Refresh()
+            End If
         End Sub
     End Class
 End Class

@@ -32,6 +32,10 @@ Public Class GridTests
         Assert.False(grid.rows(1).isSelected)
         click.Invoke(view, {New DataGridViewCellEventArgs(0, 1)})
         Assert.True(grid.rows(1).isSelected)
+        ' A report added a second time is a row of its own, and its click reaches it.
+        grid.addReport("/r/b.rpt")
+        click.Invoke(view, {New DataGridViewCellEventArgs(0, 2)})
+        Assert.Equal({True, True, False}, grid.rows.Select(Function(r) r.isSelected))
     End Sub
 
     <Fact>
@@ -58,5 +62,27 @@ Public Class GridTests
         Assert.False(row.isProcessing)
         Threading.Thread.Sleep(600)
         Assert.Equal("Error", row.status)
+
+        ' On a shown grid the processing thread refreshes it through the grid's own thread, so
+        ' the status steps on even where a call from another thread is refused.
+        Using form As New Form
+            form.Controls.Add(grid)
+            form.Show()
+            Control.CheckForIllegalCrossThreadCalls = True
+            Try
+                row.setProcessing()
+                Dim seen As New HashSet(Of String)
+                Dim until = Now.AddSeconds(1.2)
+                Do While Now < until
+                    Application.DoEvents()
+                    seen.Add(row.status)
+                    Threading.Thread.Sleep(20)
+                Loop
+                row.doneProcessing("Done")
+                Assert.Contains("Processing.", seen)
+            Finally
+                Control.CheckForIllegalCrossThreadCalls = False
+            End Try
+        End Using
     End Sub
 End Class
