@@ -114,10 +114,14 @@ Public Class Diff
             diffObj.RMRpt1 = New ObjectModel.RMReport(Rpt1, RMConfig.isDemo, RMConfig.isRegistered, RMConfig.ShowSQL, RMConfig.PromptForParameters)
             log.Debug(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString & "-" & Rpt2 & " - Add report")
             diffObj.RMRpt2 = New ObjectModel.RMReport(Rpt2, RMConfig.isDemo, RMConfig.isRegistered, RMConfig.ShowSQL, RMConfig.PromptForParameters)
+            ' A report that cannot be read comes back without its file path; RMReport logs why.
+            If diffObj.RMRpt1.FilePath Is Nothing Then Throw New Exception("Could not read report " & Rpt1)
+            If diffObj.RMRpt2.FilePath Is Nothing Then Throw New Exception("Could not read report " & Rpt2)
 
         Catch er As Exception
-            ' A load failure is shown in a message box.
+            ' A load failure is shown in a message box, and there is nothing to compare.
             MsgBox(er.Message)
+            Exit Sub
         End Try
 
         ' The rich-text row counters start at zero for each comparison.
@@ -810,11 +814,11 @@ Public Class Diff
 
                     ' Added items go to grd2 first, so its line count sets how many blank rows
                     ' grd1 receives.
-                    lineCount = writeToGrid(diffFormI.grd2, item2.rmObjectText, diffState.diffAdded, g1f1RowNum, g1f2RowNum, indicator, diffFormI, item2.state, 0)
+                    lineCount = writeToGrid(diffFormI.grd2, item2.rmObjectText, diffState.diffAdded, g2f1RowNum, g2f2RowNum, indicator, diffFormI, item2.state, 0)
                     lineCount = writeToGrid(diffFormI.grd1, "", diffState.diffAdded, g1f1RowNum, g1f2RowNum, indicator, diffFormI, item2.state, lineCount)
                     lineCount = writeToGrid(diffFormI.grdDiff, item2.rmObjectText, diffState.diffAdded, gcf1RowNum, gcf2RowNum, indicator, diffFormI, item2.state, 0)
 
-                    lineCount = writeToGrid(diffFormI.grd2diff, item2.rmObjectText, diffState.diffAdded, lastdRowNum1, lastdRowNum2, indicator, diffFormI, item2.state, 0)
+                    lineCount = writeToGrid(diffFormI.grd2diff, item2.rmObjectText, diffState.diffAdded, llastdRowNum1, llastdRowNum2, indicator, diffFormI, item2.state, 0)
                     lineCount = writeToGrid(diffFormI.grd1Diff, "", diffState.diffAdded, lastdRowNum1, lastdRowNum2, indicator, diffFormI, item2.state, lineCount)
                     lineCount = writeToGrid(diffFormI.grdCombinedDiff, item2.rmObjectText, diffState.diffAdded, lllastdRowNum1, lllastdRowNum2, indicator, diffFormI, item2.state, 0)
 

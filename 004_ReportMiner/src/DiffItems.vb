@@ -2,8 +2,8 @@ Option Explicit On
 Option Strict On
 
 ''' <summary>
-''' Ordered list of DiffItem entries for a report comparison. The entries live in an inner list that
-''' is created on the first Add.
+''' Ordered list of DiffItem entries for a report comparison. The entries live in the inherited
+''' list, which mCol names from the first Add.
 ''' </summary>
 Public Class DiffItems
     Inherits System.Collections.ArrayList
@@ -40,7 +40,7 @@ Public Class DiffItems
             objNewMember.Children = CType(children, DiffItems)
         End If
         If mCol Is Nothing Then
-            mCol = New ArrayList
+            mCol = Me
         End If
         mCol.Add(objNewMember)
         'return the object created
@@ -54,7 +54,7 @@ Public Class DiffItems
     End Property
     Public ReadOnly Property Count() As Long
         Get
-            ' Gives 0 before the first Add has created the inner list.
+            ' Gives 0 before the first Add has named the list.
             If mCol Is Nothing Then
                 Count = 0
             Else

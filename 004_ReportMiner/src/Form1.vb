@@ -25,9 +25,14 @@ Public Class Form1
     Private Sub logon_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
                 Handles logon.Click
 
-        ' logonToRAS rethrows on failure and nothing here catches it, so the steps below,
+        ' logonToRAS rethrows on failure and its message is shown here, so the steps below,
         ' including saving the login settings, run only after a successful logon.
-        logonToRAS()
+        Try
+            logonToRAS()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+            Exit Sub
+        End Try
 
         ' Must follow logonToRAS, since it reads the rptAppServer that call creates.
         populateRASRptList()
@@ -106,10 +111,14 @@ Public Class Form1
                 report.Dispose()
                 report = Nothing
             End If
-            If rptAppServer IsNot Nothing Then
-                rptAppServer.Dispose()
-            End If
         End Try
+    End Sub
+
+    Private Sub Form1_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        ' The logon serves every remote load until the form closes.
+        If rptAppServer IsNot Nothing Then
+            rptAppServer.Dispose()
+        End If
     End Sub
 
     ''' <summary>

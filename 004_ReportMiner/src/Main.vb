@@ -44,6 +44,9 @@ Public Class Main
         While r.Read
             Select Case r.NodeType
                 Case XmlNodeType.Element
+                    ' An empty setting is saved as an empty element (<ReportOwner />), which holds
+                    ' no text to read, so its setting stays empty as it is at startup.
+                    If r.IsEmptyElement Then Continue While
                     ' Element names are matched without regard to case or nesting, so the Folders
                     ' and Extract grouping written by SaveXMLSettings makes no difference when
                     ' loading.
@@ -113,6 +116,8 @@ Public Class Main
                         Case "SHOWALLVALUES"
                             r.Read()
                             RMConfig.ShowAllValues = r.Value
+                            ' ShowOnlyUsed is kept as the inverse of ShowAllValues, as in GetRMRegSettings.
+                            RMConfig.ShowOnlyUsed = If(RMConfig.ShowAllValues = 0, -1, 0)
                         Case "SUMMARYONLY"
                             r.Read()
                             RMConfig.SummaryOnly = r.Value

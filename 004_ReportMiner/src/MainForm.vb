@@ -116,15 +116,15 @@ Public Class MainForm
 
         ' get configuration values
         Call Main.GetRMConfig()
+        ' Load Log configuration file for use with log4net; it must come before the level is set,
+        ' since it sets the configured level again.
+        log4net.Config.XmlConfigurator.Configure()
         ' The level comes from RMConfig, so GetRMConfig must run first.
         ChangeLogLevel(CStr(RMConfig.LogLevel))
         log = log4net.LogManager.GetLogger("RMLog")
         ' This is logged at Error so the startup banner passes any threshold up to Error.
         log.Error("----------------------------------------------------------------------" & vbNewLine & System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString & "-MainForm loaded")
         log = log4net.LogManager.GetLogger("RMLog")
-
-        ' Load Log configuration file for use with log4net
-        log4net.Config.XmlConfigurator.Configure()
 
         ' check for license file
         If RMConfig.ProtectMe Then
@@ -218,7 +218,7 @@ Public Class MainForm
             sread.Close()
             sr.Close()
             response.Close()
-            If latestVersion > curVersion Then
+            If New Version(latestVersion.Trim()) > New Version(curVersion) Then
                 MessageBox.Show("An update is available.  Please download the latest version by clicking the 'Help' button to request the download file.", "Check for Report Miner Update", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions), "http://www.vendor.example/Downloads/Downloads.htm", "")
             Else
                 MsgBox("No updates are available.  Your product is fully up to date.", 0, "Check For Updates")
@@ -262,9 +262,9 @@ Public Class MainForm
 
         Try
             If log.IsDebugEnabled Then log.Debug("step1")
-            ' This path always uses PROGRAMDATA, not the fallback chosen in New. Report files must
-            ' therefore sit in %PROGRAMDATA%\ReportMiner\Reports.
-            rptProcess.Load(Environment.GetEnvironmentVariable("PROGRAMDATA") + "\ReportMiner\Reports\" & sReportName)
+            ' Report files sit in the Reports folder of the program's data folder chosen in New,
+            ' %PROGRAMDATA%\ReportMiner\Reports or its fallback.
+            rptProcess.Load(strRMPath + "\Reports\" & sReportName)
             If log.IsDebugEnabled Then log.Debug("step2")
 
             paramCount = rptProcess.DataDefinition.ParameterFields.Count()

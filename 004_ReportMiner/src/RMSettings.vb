@@ -454,8 +454,9 @@ Public Class RMSettings
         ' When the text does not start with it, it is treated as a folder and a connection string
         ' is built from it. Otherwise ConnectionString keeps its previous value.
         If String.Compare(Strings.Left(RMConfig.DBPath, 45), "Provider=Microsoft.JET.OLEDB.4.0;Data Source=") <> 0 Then
-            ' The path is joined directly to the file name, so it needs its trailing backslash.
-            ' For example "C:\Data\" gives "...Data Source=C:\Data\RptMiner5.mdb;".
+            ' The path is joined directly to the file name, so a typed folder gets the trailing
+            ' backslash of dialog picks: "C:\Data" gives "...Data Source=C:\Data\RptMiner5.mdb;".
+            If Not RMConfig.DBPath.EndsWith("\") Then RMConfig.DBPath = RMConfig.DBPath & "\"
             RMConfig.ConnectionString = "Provider=Microsoft.JET.OLEDB.4.0;Data Source=" & RMConfig.DBPath & "RptMiner5.mdb;"
         End If
     End Sub

@@ -91,10 +91,8 @@ Public Class WordDocWriter
         'if we don't have an instance of word, get one
         setWordApplication()
 
-        'add a new document from our selected template
-        wordApplication.documents.add()
+        'open our selected template as the new document
         wordApplication.Documents.Open(docTemplate.templatePath)
-        wordApplication.Documents.open("")
 
         ' Cached after the template is opened, so all later writes go to the active template-based
         ' document.

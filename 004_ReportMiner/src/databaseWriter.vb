@@ -230,9 +230,9 @@ Public Class databaseWriter : Inherits ReportWriter
             tableId = 0
             objectSummaryId = 0
             conditionalFormulaId = 0
-            ' Only fillreportdata and fillDatabaseTableLinksTable can return nonzero. The
-            ' other fill functions return the Integer default 0, so their failures reach the
-            ' Catch only as exceptions.
+            ' Only fillreportdata, fillDatabaseTableLinksTable and fillAreasData can return
+            ' nonzero. The other fill functions return the Integer default 0, so their failures
+            ' reach the Catch only as exceptions.
             If fillreportdata(masterReport) <> 0 Then
                 Throw New System.Exception("Error updating Report table in database")
             End If
@@ -314,7 +314,7 @@ Public Class databaseWriter : Inherits ReportWriter
                 retrieved = -1
             Else
                 retrieved = 0
-                rmCmd.CommandText = "Select reportOwner_id from reportowner where name = " & formatString(RMConfig.ReportOwner)
+                rmCmd.CommandText = "Select reportOwner_id from reportowner where name = " & formatString(reportOwner)
                 rstReportId = rmCmd.Execute
                 If Not rstReportId.EOF Then
                     retrieved = rstReportId.Fields("ReportOwner_Id").Value
@@ -727,7 +727,7 @@ Public Class databaseWriter : Inherits ReportWriter
     ''' calling this can insert rows. The order of attempts is: an existing fields row, then a
     ''' DatabaseFields row whose id is reused, then a brand new field.
     ''' </summary>
-    Private Function getFieldId(ByVal fieldName As String, ByVal reportId As Long, ByVal fieldkind As String) As Long
+    Private Function getFieldId(ByVal fieldName As String, ByVal reportId As Long, ByVal fieldkind As String, Optional ByVal insertIfMissing As Boolean = True) As Long
         Dim rs As Recordset
         rmCmd.CommandText = "select field_id from fields where Name = " & formatString(fieldName) & " and report_id = " & reportId & " and kind = " & formatString(fieldkind)
         rs = rmCmd.Execute()
@@ -761,11 +761,13 @@ Public Class databaseWriter : Inherits ReportWriter
                         End If
                     Next
                 Next
-            Else
+            ElseIf insertIfMissing Then
                 ' Neither table knows the name, so a new id is allocated. insertField2 returns
                 ' 0 and shows a message when the insert fails.
                 getFieldId = insertField2(fieldName, fieldkind)
-
+            Else
+                ' The caller writes the missing field itself.
+                getFieldId = -1
             End If
 
         Else
@@ -891,6 +893,7 @@ Public Class databaseWriter : Inherits ReportWriter
     End Function
     ''' <summary>
     ''' GroupNumber is the zero-based position in the list, not a value taken from the group.
+    ''' field_id is the fields row of the group's field, found as field objects find it.
     ''' </summary>
     Private Function fillGroupNameFieldsData(ByVal groupNameFields As List(Of RMGroup)) As Integer
         If log.IsDebugEnabled() Then log.Debug("Writing groupNameFields data")
@@ -902,7 +905,7 @@ Public Class databaseWriter : Inherits ReportWriter
 
             Dim groupNameFld As RMGroup
             groupNameFld = groupNameFields.Item(counter)
-            fieldTableId = insertField(groupNameFld.field)
+            fieldTableId = getFieldId(groupNameFld.field.name, report_id, groupNameFld.field.kind)
             sqlstr = "insert into GroupNameFields (field_id, report_id, name, " _
             & "GroupNameConditionFormula, GroupNameFieldName, GroupNumber, NumberOfBytes, " _
             & "ValueType) values (" _
@@ -1015,7 +1018,7 @@ Public Class databaseWriter : Inherits ReportWriter
                 specvarfield = specialvarfields.Item(counter)
                 'Check if the specvar field is already entered.
                 'If it is, then we just retrieve it. 
-                alreadyExists = getFieldId(specvarfield.Name, report_id, specvarfield.kind)
+                alreadyExists = getFieldId(specvarfield.Name, report_id, specvarfield.kind, False)
                 ' Exit For leaves the loop at the first field already present, so entries
                 ' after it in the list are not written either.
                 If alreadyExists <> -1 Then
@@ -1043,8 +1046,8 @@ Public Class databaseWriter : Inherits ReportWriter
     ''' <summary>
     ''' area_id is the zero-based position in the list, not an autonumber. Area ids are
     ''' therefore unique only together with report_id, and they depend on list order. An
-    ''' exception on any area stops the remaining areas and is logged at debug level only; the
-    ''' function still returns 0.
+    ''' exception on any area stops the remaining areas, is logged at debug level and makes the
+    ''' function return -1.
     ''' </summary>
     Private Function fillAreasData(ByVal areas As List(Of RMArea)) As Integer
 
@@ -1085,6 +1088,7 @@ Public Class databaseWriter : Inherits ReportWriter
             Next count
         Catch ex As System.Exception
             If log.IsDebugEnabled() Then log.Debug("Error writing ParagraphFormatting: " & ex.ToString)
+            fillAreasData = -1
         End Try
     End Function
 
@@ -1349,11 +1353,11 @@ Public Class databaseWriter : Inherits ReportWriter
         Dim sqlstr As String
         Dim fieldId As Long
         Dim Status As Integer
-        ' The lookup uses the object's kind, while the FieldObjects row stores the field's own
-        ' kind.
-        fieldId = getFieldId(fieldObject.Field.name, reportId, fieldObject.kind)
+        ' The lookup uses the field's own kind, as the FieldObjects row stores it. A field that no
+        ' earlier step wrote gives -1.
+        fieldId = getFieldId(fieldObject.Field.name, reportId, fieldObject.Field.kind, False)
         If fieldId = -1 Then
-            If fieldObject.objKind = RMObjectKind.rmFieldObject Then
+            If fieldObject.objKind = RMObjectKind.rmFieldObject AndAlso TypeOf fieldObject.Field Is RMSpecialField Then
                 'If the field is not found in the fields table, add it.
                 ' The RMField on a field object is actually a special variable.
                 ' So, write that info.
@@ -1361,8 +1365,8 @@ Public Class databaseWriter : Inherits ReportWriter
                 s.Add(fieldObject.Field)
                 fillSpecialVarFieldsData(s)
             End If
-            ' Looked up again so that the id of the row just written is used.
-            fieldId = getFieldId(fieldObject.Field.name, reportId, fieldObject.kind)
+            ' Looked up again so that the id of the row just written is used, or one is written.
+            fieldId = getFieldId(fieldObject.Field.name, reportId, fieldObject.Field.kind)
         End If
 
 

@@ -230,7 +230,9 @@ Public Class dbCreator
                 UpdateRMDBControl(sVersion, rmCmd, "U")
 
             Catch ex As Exception
+                ' The later steps are not applied over a failed one, so this one is retried.
                 log.Debug("Error applying dbd update 5.05: " & ex.ToString)
+                Throw
             End Try
 
         End If
@@ -349,9 +351,8 @@ Public Class dbCreator
 
         End If
 
-        ' The whole step is inside one Try with an empty Catch. If the drop fails, the create and
-        ' the version update are skipped silently, sVersion stays below "5.2.2", and the 5.2.3
-        ' step still runs.
+        ' The whole step is inside one Try. If the drop or the create fails, the version update is
+        ' skipped and the failure leaves the method, so no later step runs over it.
         If sVersion < "5.2.2" Then
 
             Try
@@ -379,6 +380,7 @@ Public Class dbCreator
                 UpdateRMDBControl(sVersion, rmCmd, "U")
 
             Catch ex As Exception
+                Throw
             End Try
         End If
 

@@ -112,14 +112,8 @@ Namespace Word
         Friend ReadOnly List As New List(Of Document)
         Friend Active As Document
 
-        Public Function Add() As Document
-            Return Opened(New Document(Me))
-        End Function
-
-        ''' <summary>Opens a template file (format at the top of this file). An empty name opens
-        ''' nothing: the active document stays the one in use.</summary>
+        ''' <summary>Opens a template file (format at the top of this file).</summary>
         Public Function Open(FileName As Object) As Document
-            If String.IsNullOrEmpty(CStr(FileName)) Then Return Active
             Dim doc As New Document(Me)
             doc.Load(CStr(FileName))
             Return Opened(doc)

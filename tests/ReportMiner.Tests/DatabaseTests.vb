@@ -64,6 +64,14 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub FieldObjectsPointAtTheirFieldsAndSpecialFieldsGetTheirRows()
+        ProcessReports("Orders.rpt")
+        Assert.Equal({"1"}, Query("select count(*) from Fields where Name = 'Tax'"))
+        Assert.Equal(Query("select Field_Id from Fields where Name = 'Tax'"), Query("select Field_Id from FieldObjects where Name = 'Tax'"))
+        Assert.Contains("Special Field (Number)", Query("select s.Name from SpecialVarFields s, FieldObjects o where o.Report_Id = s.Report_Id and o.Field_Id = s.Field_Id"))
+    End Sub
+
+    <Fact>
     Public Sub OwnersAreAddedRenamedAndDeletedAndTheOwnerGoesOnTheReportsRow()
         Using boxes As New MessageBoxes
             Dim owners As New RptOwner
@@ -84,7 +92,10 @@ Public Class DatabaseTests
             owners.btnSave.PerformClick()
             Assert.Equal("Robert", RMConfig.ReportOwner)
             Assert.Equal({"1 Ann", "2 Robert"}, Query("select ReportOwner_Id || ' ' || Name from ReportOwner"))
+            ' The owner is found without the spaces and line break around it.
+            RMConfig.ReportOwner = " Robert" & vbCrLf
             ProcessReports("Catalog.rpt")
+            RMConfig.ReportOwner = "Robert"
             Assert.Equal({"2"}, Query("select ReportOwner_Id from Reports"))
 
             owners.cboRptOwners.SelectedIndex = 0
@@ -123,7 +134,9 @@ Public Class DatabaseTests
         For Each definition In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Reports"))
             File.Copy(definition, Path.Combine(data, "ReportMiner", "Reports", Path.GetFileName(definition)))
         Next
-        Environment.SetEnvironmentVariable("PROGRAMDATA", data)
+        ' The definitions are read from the data folder MainForm chose, here without PROGRAMDATA.
+        MainForm.strRMPath = Path.Combine(data, "ReportMiner")
+        Environment.SetEnvironmentVariable("PROGRAMDATA", Nothing)
         MainForm.log = log4net.LogManager.GetLogger("RMLog")
 
         Assert.Equal({"Catalog.rpt " & DataFile("Catalog.rpt") & " Catalogue Sales -1", "Orders.rpt " & DataFile("Orders.rpt") & " Orders by Country Sales -1"},
@@ -133,12 +146,14 @@ Public Class DatabaseTests
         Assert.Equal({"Catalog.rpt Customer Customer", "Orders.rpt Customer Customer", "Orders.rpt Orders Orders", "Catalog.rpt Products Products"},
                      Shown("ByTableToolStripMenuItem_Click"))
 
-        ' Report-Column XRef: each report's columns and what uses them (its field, the record selection,
-        ' a formula), in the order of the sort keys; rows that differ only in their use may come in any order.
+        ' Report-Column XRef: each report's columns and what uses them (its field or group, the record
+        ' selection, a formula), in the order of the sort keys; rows that differ only in their use may
+        ' come in any order.
         Dim columns = {"Catalog.rpt Products.Category Products.Category String Field", "Catalog.rpt Products.ProductID Products.ProductID Int [32 bit signed] Field",
+                       "Orders.rpt Customer.Country Customer.Country String Field",
                        "Orders.rpt Customer.CustomerID Customer.CustomerID Int [32 bit signed] Field", "Orders.rpt Orders.Amount Orders.Amount Currency Field",
                        "Orders.rpt Orders.Amount Orders.Amount Currency Formula", "Orders.rpt Orders.Amount Orders.Amount Currency Selection",
-                       "Orders.rpt Orders.OrderDate Orders.OrderDate Date Formula"}
+                       "Orders.rpt Orders.OrderDate Orders.OrderDate Date Field", "Orders.rpt Orders.OrderDate Orders.OrderDate Date Formula"}
         Dim inOrder = Sub(expected As IEnumerable(Of String), rows As List(Of String))
                           Assert.Equal(expected.OrderBy(Function(r) r), rows.OrderBy(Function(r) r))
                           Assert.Equal(expected.Select(Function(r) r.Remove(r.LastIndexOf(" "))), rows.Select(Function(r) r.Remove(r.LastIndexOf(" "))))

@@ -39,6 +39,11 @@ Public Class DiffTests
         Return grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) CStr(r.Cells(0).Value) = Marker).Select(Function(r) r.Index).ToList()
     End Function
 
+    ' The line numbers a grid shows in the given file's column, blank rows left out.
+    Private Shared Function Numbers(ByVal grid As DataGridView, ByVal column As Integer) As List(Of Integer)
+        Return grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) (CStr(r.Cells(column).Value) & "").Trim()).Where(Function(n) n <> "").Select(Function(n) CInt(n)).ToList()
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each f In Application.OpenForms.OfType(Of DiffForm).ToList()
             f.Close()
@@ -56,6 +61,10 @@ Public Class DiffTests
         Assert.Contains("Old, {Items.Qty} - 1", Texts(form.grd1, True))
         Assert.Contains("New, {Items.Qty} + 1", Texts(form.grd2, True))
         Assert.Equal(form.grd1.RowCount, form.grd2.RowCount)
+        ' Each split grid numbers its own file's lines one after another.
+        For Each lines In {Numbers(form.grd1, 1), Numbers(form.grd2, 2)}
+            Assert.Equal(Enumerable.Range(0, lines.Count), lines)
+        Next
         form.Close()
 
         Dim copy = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".rpt")
@@ -93,6 +102,17 @@ Public Class DiffTests
         For Each grid In {form.grdDiff, form.grd1, form.grd2, form.grdCombinedDiff, form.grd1Diff, form.grd2Diff}
             Assert.Equal("Comparison Complete", Texts(grid, False).Last(Function(t) t <> ""))
         Next
+    End Sub
+
+    <Fact>
+    Public Sub AReportThatCannotBeReadIsSaidAndNothingIsCompared()
+        Dim grid As New ExtractGrid
+        grid.addReports({DataFile("Stock1.rpt"), DataFile("Missing.rpt")})
+        Using boxes As New MessageBoxes
+            Diff.diff(grid.rows, 0, 1, 0, False)
+            Assert.Single(boxes.Texts)
+        End Using
+        Assert.Empty(Application.OpenForms.OfType(Of DiffForm))
     End Sub
 
     <Fact>

@@ -48,14 +48,24 @@ Public Class Form1Tests
         Assert.Equal({"ReportHeaderArea1", vbTab & "ReportHeaderSection1", "PageHeaderArea1", vbTab & "PageHeaderSection1",
                       "DetailArea1", vbTab & "DetailSection1", vbTab & vbTab & "CustomerName",
                       "ReportFooterArea1", vbTab & "ReportFooterSection1", "PageFooterArea1", vbTab & "PageFooterSection1"}, lines)
+
+        ' Another report loads on the same logon.
+        Using boxes As New MessageBoxes
+            reports.SelectedItem = "Orders.rpt"
+            CType(Control("loadRemoteReport"), Button).PerformClick()
+            Assert.Empty(boxes.Texts)
+        End Using
+        Assert.Contains(vbTab & vbTab & "Amount1", Control("textBox1").Text)
     End Sub
 
     <Fact>
     Public Sub RefusedLogonSaysSo()
-        Dim refused = Assert.Throws(Of Exception)(Sub() LogOn("elsewhere", "secEnterprise"))
-        Assert.StartsWith("Sorry - you could not be logged on: ", refused.Message)
-        refused = Assert.Throws(Of Exception)(Sub() LogOn(Environment.MachineName, "secLDAP"))
-        Assert.StartsWith("Sorry - you could not be logged on: ", refused.Message)
+        Using boxes As New MessageBoxes
+            LogOn("elsewhere", "secEnterprise")
+            LogOn(Environment.MachineName, "secLDAP")
+            Assert.Equal(2, boxes.Texts.Count)
+            Assert.All(boxes.Texts, Sub(t) Assert.StartsWith("Sorry - you could not be logged on: ", t))
+        End Using
         Assert.Empty(CType(Control("rasRpts"), ComboBox).Items)
     End Sub
 

@@ -1,4 +1,6 @@
 Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
 Imports ReportMiner
 Imports ReportMinerGrid
 Imports Xunit
@@ -89,6 +91,11 @@ Public Class ProcessTests
             Assert.Equal(output, settings.txtRMDFolder.Text)
             Assert.Equal({"Classic", "Default"}, settings.cboTemplate.Items.Cast(Of String)())
             Assert.Equal("Classic", settings.cboTemplate.Text)
+
+            ' A database folder typed without its separator gets one.
+            settings.txtDBPath.Text = output & "db"
+            GetType(Control).GetMethod("OnLostFocus", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(settings.txtDBPath, {EventArgs.Empty})
+            Assert.Equal("Provider=Microsoft.JET.OLEDB.4.0;Data Source=" & output & "db\RptMiner5.mdb;", RMConfig.ConnectionString)
 
             settings.chkGenerateWord.Checked = True
             settings.cboTemplate.SelectedItem = "Default"

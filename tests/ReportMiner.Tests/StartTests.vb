@@ -53,6 +53,8 @@ Public Class StartTests
         Assert.Contains("<OutputTemplate>Classic</OutputTemplate>", settings)
         Assert.Contains("<CreateRMDFile>-1</CreateRMDFile>", settings)
         Assert.Contains("RptMiner5.mdb", settings)
+        ' The log is set up before its level and the start is logged.
+        Assert.Contains("-MainForm loaded", File.ReadAllText(Path.Combine(data, "ReportMiner", "ReportMiner.log")))
     End Sub
 
     <Fact>
@@ -78,5 +80,14 @@ Public Class StartTests
         Assert.Equal(-1, RMConfig.CreateWordDoc)
         ' A connection string under five characters counts as missing and gets the default.
         Assert.Equal("Provider=Microsoft.JET.OLEDB.4.0;Data Source=" & RMConfig.DBPath & "RptMiner5.mdb;", RMConfig.ConnectionString)
+
+        ' An empty setting reads back empty, and ShowOnlyUsed follows ShowAllValues.
+        RMConfig.ReportOwner = ""
+        RMConfig.ShowAllValues = -1
+        Main.SaveXMLSettings(MainForm.strRMPath & "\RMConfig.XML")
+        RMConfig.ShowOnlyUsed = -1
+        Main.GetRMConfig()
+        Assert.Equal("", CStr(RMConfig.ReportOwner))
+        Assert.Equal(0, CInt(RMConfig.ShowOnlyUsed))
     End Sub
 End Class
