@@ -182,7 +182,7 @@ Public Class DiffForm
                     If Me.grd1.Rows(cnt0).Cells(0).Value = Chr(133) Then
                         Me.grd1.CurrentCell = Me.grd1.Rows(cnt0).Cells(0)
                         Me.grd1.FirstDisplayedCell = Me.grd1.CurrentCell
-                        If cnt0 <= Me.grd2.RowCount Then
+                        If cnt0 < Me.grd2.RowCount Then
                             Me.grd2.CurrentCell = Me.grd2.Rows(cnt0).Cells(0)
                             Me.grd2.FirstDisplayedCell = Me.grd2.CurrentCell
                         End If
@@ -194,9 +194,9 @@ Public Class DiffForm
                 Dim cnt1 As Integer = Me.grdDiff.CurrentCell.RowIndex
                 Dim cnt2 As Integer = Me.grdDiff.RowCount
                 ' Combined view searches only grdDiff, whichever of grdDiff and grdCombinedDiff is
-                ' visible. The scan starts two rows below the current row, and every scanned
+                ' visible. The scan starts on the row after the current row, and every scanned
                 ' row is left selected.
-                For cnt0 As Integer = cnt1 + 2 To cnt2 - 2
+                For cnt0 As Integer = cnt1 + 1 To cnt2 - 2
                     Me.grdDiff.Rows(cnt0).Selected = True
                     If Me.grdDiff.Rows(cnt0).Cells(0).Value = Chr(133) Then
                         Me.grdDiff.CurrentCell = Me.grdDiff.Rows(cnt0).Cells(0)

@@ -49,6 +49,7 @@ Public Class Form1
     '***********************************************************************
     Private Sub logonToRAS()
 
+        If rptAppServer IsNot Nothing Then rptAppServer.Dispose()
         rptAppServer = New ReportAppServer
 
         Try
@@ -72,9 +73,8 @@ Public Class Form1
             Dim rptList As List(Of String) = rptAppServer.getAllReports()
 
             'add to combobox:
+            rasRpts.Items.Clear()
             For i = 0 To rptList.Count - 1
-                ' Items are appended without clearing, so logging on again lists each report a
-                ' second time.
                 rasRpts.Items.Add(rptList.Item(i))
             Next
 
@@ -170,6 +170,7 @@ Public Class Form1
         Finally
             If report IsNot Nothing Then
                 report.Close()
+                report.Dispose()
                 report = Nothing
             End If
 

@@ -235,7 +235,7 @@ Public Class Main
         RMConfig.RptPath = rkApp.GetValue("RptPath", Application.ExecutablePath)
         rkApp = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Cynedex Group\Report Miner\Extract", True)
 
-        RMConfig.DocPath = rkApp.GetValue("DocPath", IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.CodeBase) & "Output\")
+        RMConfig.DocPath = rkApp.GetValue("DocPath", Application.StartupPath & "\Output\")
         RMConfig.RmdPath = rkApp.GetValue("RMDPath", RMConfig.DocPath)
         RMConfig.DBPath = rkApp.GetValue("DBPath", RMConfig.DocPath)
 
@@ -250,7 +250,7 @@ Public Class Main
 
         RMConfig.ShowTables = rkApp.GetValue("ShowTables", -1)
         RMConfig.ShowDBCols = rkApp.GetValue("ShowDBCols", -1)
-        RMConfig.ShowFormulas = rkApp.GetValue("gShowFormulas", -1)
+        RMConfig.ShowFormulas = rkApp.GetValue("ShowFormula", -1)
         RMConfig.ShowParmeters = rkApp.GetValue("ShowParameters", -1)
         RMConfig.ShowGroups = rkApp.GetValue("ShowGroups", -1)
         RMConfig.ShowSQL = rkApp.GetValue("ShowSQL", -1)

@@ -79,8 +79,8 @@ Public Class RMDWriter
     Private Sub writeDocumentHeader(ByVal rptTitle As String, ByVal writerConfig As WriterConfig)
         sr.WriteLine("Report File: " & rptTitle)
         ' FileDateTime needs fullFilePath to name an existing file. The hh pattern gives a 12-hour
-        ' time with no AM/PM marker.
-        sr.WriteLine("Report File DateTime: " & Format(FileDateTime(fullFilePath), "dd-MMM-yyyy 'at' hh:mm:ss"))
+        ' time, followed by its AM/PM marker.
+        sr.WriteLine("Report File DateTime: " & Format(FileDateTime(fullFilePath), "dd-MMM-yyyy 'at' hh:mm:ss tt"))
         sr.WriteLine("")
 
         sr.WriteLine("Report Miner, Version " & Application.ProductVersion & " - Copyright 1999-" & CStr(Year(Now)) & ", The Cynedex Group (www.vendor.example)")
@@ -144,10 +144,11 @@ Public Class RMDWriter
     End Sub
 
     Friend Overrides Sub abandonOutput()
+        If sr IsNot Nothing Then sr.Close()
     End Sub
 
     ''' <summary>
-    ''' The streams are closed in saveOutput; this only clears the references.
+    ''' The streams are closed in saveOutput, or in abandonOutput; this only clears the references.
     ''' </summary>
     Friend Overrides Sub cleanup()
         sr = Nothing

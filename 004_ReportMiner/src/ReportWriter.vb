@@ -1075,7 +1075,7 @@ Public MustInherit Class ReportWriter
                 writePropertySectionText("Paragraph " & CStr(j + 1), paragraph.ToString & ", " & paragraph.FontColor.ToString)
                 writePropertySectionText(tabPrefix & "Indent and Spacing: " & paragraph.IndentAndSpacingFormat.ToString)
                 For i = 0 To paragraph.TabStops.Count - 1
-                    writePropertySectionText(tabPrefix & "Tab " & CStr(j) & ": " & paragraph.TabStops(i).ToString)
+                    writePropertySectionText(tabPrefix & "Tab " & CStr(i) & ": " & paragraph.TabStops(i).ToString)
                 Next
             Next
         End If

@@ -43,8 +43,6 @@ Public Class WordDocWriter
     Private Sub setWordApplication()
         'if we don't have an instance of word, get one
         If wordApplication Is Nothing Then
-            ' halfInchIndent is only computed in this branch. A writer that finds the shared
-            ' instance already running keeps halfInchIndent at 0.
             wordApplication = CreateObject("Word.Application")
 
             ' Screen updating and as-you-type checking are turned off so Word does not redraw or
@@ -52,10 +50,10 @@ Public Class WordDocWriter
             wordApplication.screenupdating = False
             wordApplication.Options.CheckSpellingAsYouType = False
             wordApplication.Options.CheckGrammarWithSpelling = False
-
-            'do word stuff
-            halfInchIndent = CDbl(wordApplication.InchesToPoints(0.5))
         End If
+
+        'do word stuff
+        halfInchIndent = CDbl(wordApplication.InchesToPoints(0.5))
 
     End Sub
 
@@ -459,7 +457,7 @@ Public Class WordDocWriter
             selection.Move(1)
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         Finally
             ' Always runs, even when preview generation fails. It removes the whole preview
             ' folder, including anything already in it.
