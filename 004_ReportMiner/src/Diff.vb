@@ -460,9 +460,9 @@ Public Class Diff
     ''' <summary>
     ''' Writes the row-number prefix for one rich-text line. The side a line does not belong to gets
     ''' five spaces, matching the width from getRowNumber, so the text column lines up. The counters
-    ''' are passed by value, so the increments here stay local.
+    ''' are passed by reference, so each line advances them.
     ''' </summary>
-    Private Sub writeRowPrefix(ByVal rtb As RichTextBox, ByVal rowNum1 As Long, ByVal rowNum2 As Long, ByVal diffIndicator As String, ByVal insertType As diffState, ByVal textFileNum As Long)
+    Private Sub writeRowPrefix(ByVal rtb As RichTextBox, ByRef rowNum1 As Long, ByRef rowNum2 As Long, ByVal diffIndicator As String, ByVal insertType As diffState, ByVal textFileNum As Long)
 
         ' Resets the colour to black so the row numbers never take the previous line's colour.
         setDefaultRtbStyle(rtb)
@@ -485,7 +485,7 @@ Public Class Diff
                     rowNum2 += 1
                 End If
             Case diffState.diffSame
-                rtb.SelectedText = getRowNumber(rowNum1) & " " & getRowNumber(rowNum2)
+                rtb.SelectedText = getRowNumber(rowNum1) & getRowNumber(rowNum2)
                 rowNum1 += 1
                 rowNum2 += 1
         End Select
@@ -500,8 +500,8 @@ Public Class Diff
     ''' </summary>
     Private Sub writeToRtb(ByVal rtb As RichTextBox, ByVal text As String, _
                                  ByVal insertType As diffState, _
-                                 ByVal rowNum1 As Long, _
-                                 ByVal rowNum2 As Long, _
+                                 ByRef rowNum1 As Long, _
+                                 ByRef rowNum2 As Long, _
                                  ByVal diffIndicator As String, _
                                  ByVal difffromI As DiffForm, _
                                  Optional ByVal textFileNum As Long = 1)
@@ -688,8 +688,8 @@ Public Class Diff
         Dim indicator As String
         Dim lineCount, totLineCount As Long
 
-        ' writeToRtb takes row numbers by value, so it prints from these copies and does not
-        ' advance them.
+        ' writeToRtb prints from these copies and advances them; they are kept as the rich-text
+        ' counters at the end.
         Dim fileNo1RowNum = file1RowNum
         Dim fileNo2RowNum = file2RowNum
 
@@ -776,11 +776,11 @@ Public Class Diff
                     End If
 
                     If diffFormI.grd1Diff.Rows.Count < diffFormI.grd2diff.Rows.Count Then
-                        lineCount = writeToGrid(diffFormI.grd1Diff, "", diffState.diffDeleted, g1f1RowNum, g1f2RowNum, indicator, diffFormI, item1.state, diffFormI.grd2diff.Rows.Count - diffFormI.grd1Diff.Rows.Count)
+                        lineCount = writeToGrid(diffFormI.grd1Diff, "", diffState.diffDeleted, lastdRowNum1, lastdRowNum2, indicator, diffFormI, item1.state, diffFormI.grd2diff.Rows.Count - diffFormI.grd1Diff.Rows.Count)
                     End If
 
                     If diffFormI.grd1Diff.Rows.Count > diffFormI.grd2diff.Rows.Count Then
-                        lineCount = writeToGrid(diffFormI.grd2diff, "", diffState.diffAdded, g1f1RowNum, g1f2RowNum, indicator, diffFormI, item1.state, diffFormI.grd1Diff.Rows.Count - diffFormI.grd2diff.Rows.Count)
+                        lineCount = writeToGrid(diffFormI.grd2diff, "", diffState.diffAdded, llastdRowNum1, llastdRowNum2, indicator, diffFormI, item1.state, diffFormI.grd1Diff.Rows.Count - diffFormI.grd2diff.Rows.Count)
                     End If
 
             End Select
@@ -823,6 +823,8 @@ Public Class Diff
             End Select
         End If
 
+        file1RowNum = fileNo1RowNum
+        file2RowNum = fileNo2RowNum
     End Sub
 
 
@@ -1959,9 +1961,9 @@ err_getDiffItem:
 
         ' *** initialize the font
         fontrowregular = New Font(diffFormI.grdDiff.DefaultCellStyle.Font, FontStyle.Regular)
-        fontrowitalic = New Font(diffFormI.grdDiff.DefaultCellStyle.Font, FontStyle.Regular)
-        fontrowstrikeout = New Font(diffFormI.grdDiff.DefaultCellStyle.Font, FontStyle.Regular)
-        fontrowitalicstrikeout = New Font(diffFormI.grdDiff.DefaultCellStyle.Font, FontStyle.Regular)
+        fontrowitalic = New Font(diffFormI.grdDiff.DefaultCellStyle.Font, FontStyle.Italic)
+        fontrowstrikeout = New Font(diffFormI.grdDiff.DefaultCellStyle.Font, FontStyle.Strikeout)
+        fontrowitalicstrikeout = New Font(diffFormI.grdDiff.DefaultCellStyle.Font, FontStyle.Italic Or FontStyle.Strikeout)
 
         ' Subreports get a "Subreport: name" caption first. An empty name stays empty, so a
         ' subreport present on one side only shows its caption as added or deleted.

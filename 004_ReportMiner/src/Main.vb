@@ -233,6 +233,7 @@ Public Class Main
 
         ' RptPath defaults to the executable's own path when the value is absent.
         RMConfig.RptPath = rkApp.GetValue("RptPath", Application.ExecutablePath)
+        rkApp.Close()
         rkApp = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Cynedex Group\Report Miner\Extract", True)
 
         RMConfig.DocPath = rkApp.GetValue("DocPath", Application.StartupPath & "\Output\")
@@ -333,6 +334,7 @@ Public Class Main
         rkExtract.SetValue("PromptForParameters", RMConfig.PromptForParameters)
 
         rkExtract.Close()
+        rkReportMiner.Close()
         rkCynedexGroup.Close()
         rkSoftware.Close()
 

@@ -353,6 +353,11 @@ Public Class MainForm
 
         Catch ex As Exception
             MsgBox(ex.Message)
+        Finally
+            rptViewer.Dispose()
+            rptProcess.Close()
+            rptProcess.Dispose()
+            rptDocument.Dispose()
         End Try
 
     End Function

@@ -178,7 +178,7 @@ Public Class RptOwner
 
     Private Sub cboRptOwners_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboRptOwners.LostFocus
         ' Any text in the combo, picked or typed, becomes the configured owner as soon as focus
-        ' leaves it.
-        RMConfig.ReportOwner = cboRptOwners.Text
+        ' leaves it, except the placeholder shown when no owners are defined.
+        If cboRptOwners.Text <> "(None Defined)" Then RMConfig.ReportOwner = cboRptOwners.Text
     End Sub
 End Class

@@ -782,9 +782,9 @@ Public Class databaseWriter : Inherits ReportWriter
         Dim sqlstr As String
         For Each parameter In parameters
 
-            ' fieldId here is the shared class counter. insertField2 has already advanced it
-            ' and returns that same value on success.
-            fieldId = insertField2(parameter.name, parameter.kind)
+            ' fieldId here is the shared class counter. insertField2 advances it, so it then
+            ' holds this parameter's id; its result, 0 on a failed insert, is not assigned back.
+            insertField2(parameter.name, parameter.kind)
             ' The column list has 30 entries, and the value list must match it position for
             ' position. Only the first seven values come from the parameter: DisplayName goes
             ' to ParameterFieldName, type to parameterType and description to Prompt. The rest

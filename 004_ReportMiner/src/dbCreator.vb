@@ -114,7 +114,7 @@ Public Class dbCreator
                 ' The comparison is textual. "5", "5.0" and "5.2.4" all pass, because "5" is a
                 ' prefix of each, while "4.9" does not.
                 If CStr(rstControl.Fields("ControlValue").Value) >= "5" Then
-
+                    rstControl.Close()
                     Exit Sub
                 End If
 
