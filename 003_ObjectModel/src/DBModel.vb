@@ -112,12 +112,8 @@ Public Class RMDBFactory
             tbl = database.Tables(i)
             'The Xtreme Developers' Guide to the Crystal Reports .NET SDK (vol. 1), pg. 224-5 for gotcha with SQL 
             'Commands
-            If tbl.ConnectionInfo.Equals(connInfo) Or tbl.Name <> "" Then
-                ' A table with a non-empty name is kept whatever its connection, so every
-                ' named table in the report's database appears under every server. A table
-                ' with an empty name is kept only when its connection info equals this
-                ' server's. Or evaluates both sides, so tbl.ConnectionInfo is read for
-                ' every table, named or not.
+            If tbl.ConnectionInfo.Equals(connInfo) Then
+                ' Only the tables whose connection info equals this server's are kept.
                 newTable = New RMTable(tbl.Name, tbl.Alias, tbl.Description, tbl.DataFields, parentRpt)
                 tables.Add(newTable)
             End If
@@ -486,7 +482,7 @@ Inherits RMExportFormat
 
 Dim _baseAreaGroupNumber As Integer
 Dim _baseAreaType As String
-Dim _constantColWidth As Integer
+Dim _constantColWidth As Double
 Dim _exportImages As Boolean
 Dim _exportObjectFormatting As Boolean
 Dim _exportPageHeaderAndFooter As Boolean
@@ -501,10 +497,8 @@ Public Sub New(ByVal excelDataFormat As DataOnlyExcelExportFormatOptions)
     With excelDataFormat
         _baseAreaGroupNumber = .BaseAreaGroupNumber
         _baseAreaType = LookupHelper.getAreaKind(.BaseAreaType)
-        ' CInt rounds to the nearest whole number, and halves go to the even neighbour:
-        ' 2.5 becomes 2 and 3.5 becomes 4. Any width under 0.5 is stored as 0.
-        ' RMExcelFormat keeps the same converted value as a Double.
-        _constantColWidth = CInt(Converter.toInches(.ConstantColWidth))
+        ' Kept in inches as a Double, as RMExcelFormat keeps it.
+        _constantColWidth = Converter.toInches(.ConstantColWidth)
         _exportImages = .ExportImages
         _exportObjectFormatting = .ExportObjectFormatting
         _exportPageHeaderAndFooter = .ExportPageHeaderAndFooter
@@ -529,7 +523,7 @@ Public ReadOnly Property BaseAreaType() As String
     End Get
 End Property
 
-Public ReadOnly Property ConstantColWidth() As Integer
+Public ReadOnly Property ConstantColWidth() As Double
     Get
         Return _constantColWidth
     End Get

@@ -8,7 +8,8 @@ Public Class ExtractHelper
         Try
             Dim strContents As String
             Dim objReader As IO.StreamReader
-            objReader = New IO.StreamReader(FullPath, System.Text.Encoding.UTF7)
+            ' Each byte becomes the character of the same code, so offsets in the text are offsets in the file.
+            objReader = New IO.StreamReader(FullPath, System.Text.Encoding.GetEncoding("iso-8859-1"))
 
             strContents = objReader.ReadToEnd()
             objReader.Close()
@@ -90,7 +91,7 @@ Public Class ExtractHelper
         Dim FullDate As Date
         Dim outDur As Long
 
-        If inField = "" Then
+        If Len(inField) < 4 Then
             FullDate = "1/1/1970"
             Return FullDate
         End If
@@ -137,7 +138,8 @@ Public Class ExtractHelper
         Dim outDur, outSec, outTime As Long
         Dim outHour As Long
 
-        ' inField needs at least four characters; an empty field makes Asc throw here.
+        ' A field shorter than four characters holds no time.
+        If Len(inField) < 4 Then Return ""
         TimePart = Asc(Mid(inField, 4, 1)) / 256
         inField = Right(inField, 4)
         If Asc(Mid(inField, 1, 1)) = 0 And _
@@ -170,6 +172,6 @@ Public Class ExtractHelper
 
         End If
 
-        Return (outDur)
+        Return (sHours)
     End Function
 End Class

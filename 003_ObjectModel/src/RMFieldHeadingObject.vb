@@ -93,6 +93,7 @@ Public Class RMFieldHeadingObject
             ' There must be at least one paragraph; with none, _Paragraphs(0) throws
             ' ArgumentOutOfRangeException.
             Dim _firstPalignment As String = _Paragraphs(0).Alignment
+            _alignment = _firstPalignment
             Dim _firstPfontColor As String = _Paragraphs(0).FontColor.Color
             Dim _firstPfont As RMFont = _Paragraphs(0).FontColor.Font
             ' Every paragraph and element is compared with the first paragraph, not with its

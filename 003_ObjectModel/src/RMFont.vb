@@ -111,8 +111,9 @@ Public Class RMFont
     ''' </summary>
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
         Dim _rtfont As RMFont
-        ' An argument that cannot be converted to RMFont raises InvalidCastException, and the
-        ' method returns False.
+        ' Nothing, or an argument that cannot be converted to RMFont (InvalidCastException),
+        ' returns False.
+        If obj Is Nothing Then Return False
         Try
             _rtfont = obj
         Catch ex As Exception

@@ -43,6 +43,7 @@ Public MustInherit Class RMRptObject
             ' readable value after this constructor returns.
             _displayName = .Name
             _objNum = objNum
+            _parentSection = parentSection
 
             'getting the rpt part bookmark object only gets the information already 
             'available in the report and doesn't involve retrieving record data, so it is safe

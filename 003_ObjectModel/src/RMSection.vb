@@ -60,12 +60,13 @@ Public Class RMSection
                 _PageOrientation = LookupHelper.getPaperOrientation(.PageOrientation)
             End With
 
-            ' Height is kept both as converted inches for display and as raw twips, and the twips
-            ' value is what advances designerTop.
+            ' Height and width are kept both as converted inches for display and as raw twips, and
+            ' the height in twips is what advances designerTop.
             _height = Converter.toInches(.Height)
             _heightTwips = .Height
             _name = LookupHelper.getSectionName(crSection, parentArea, sectionNum, groupCounter)
             _width = Converter.toInches(.Width)
+            _widthTwips = .Width
 
             _Parent = parentRMArea
 

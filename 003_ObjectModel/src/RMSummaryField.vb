@@ -43,7 +43,7 @@ Public Class RMSummaryField
         _group = parentRpt.getGroupByField(groupFormulaForm, Nothing)
 
         _displayName = formulaForm.Replace(_summarizedField.name, _summarizedField.DisplayName).Replace("(", "").Replace(")", "")
-        _displayName = _displayName.Replace(", " & _group.field.name, "")
+        If _group IsNot Nothing Then _displayName = _displayName.Replace(", " & _group.field.name, "")
     End Sub
 
     Public ReadOnly Property operation As String

@@ -29,21 +29,19 @@ Public Class RMExportFormats
 
 #Region "Constructors"
     Sub New(ByVal exportFormats As XMLExportFormats, ByVal defaultExportSelection As Integer, ByVal rptClientDoc As ISCDReportClientDocument)
-        ' An empty or missing format list exits before any saved options are read, so the lists
-        ' stay empty and every single-format property stays Nothing.
-        If exportFormats Is Nothing OrElse exportFormats.Count = 0 Then Exit Sub
-
-        'Set XML format
-        For i As Integer = 0 To exportFormats.Count - 1
-            ' Every XML format gets the same default flag, so the suffix goes on either all names
-            ' or none. Any non-zero selection counts as a default.
-            Dim xmlFormat As New RMXMLExportFormat(exportFormats(i), defaultExportSelection <> 0)
-            ' The same instance goes into both lists. ExportFormats lists the XML formats first,
-            ' then CSV, RTF, HTML, Excel, PDF, data-only Excel, text and the XML options.
-            ' Reordering these blocks changes that listing order.
-            Me._exportFormats.Add(xmlFormat)
-            Me._xmlExportFormats.Add(xmlFormat)
-        Next
+        ' A missing format list adds no XML format; the saved options below are read either way.
+        If exportFormats IsNot Nothing Then
+            'Set XML format
+            For i As Integer = 0 To exportFormats.Count - 1
+                ' Only the format at the default selection's index is marked as the default.
+                Dim xmlFormat As New RMXMLExportFormat(exportFormats(i), defaultExportSelection = i)
+                ' The same instance goes into both lists. ExportFormats lists the XML formats first,
+                ' then CSV, RTF, HTML, Excel, PDF, data-only Excel, text and the XML options.
+                ' Reordering these blocks changes that listing order.
+                Me._exportFormats.Add(xmlFormat)
+                Me._xmlExportFormats.Add(xmlFormat)
+            Next
+        End If
 
         'There is no default export formats, so we need to get the SavedExportOptions.
         'Set character separated values format

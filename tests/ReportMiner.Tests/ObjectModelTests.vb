@@ -70,6 +70,7 @@ Public Class ObjectModelTests
                       "Group Footer #1", "Report Footer", "Page Footer"}, rpt.Areas.Select(Function(a) a.Sections(0).name))
         Dim detail = rpt.Areas(4).Sections(0)
         Assert.Equal(1500, detail.Top)
+        Assert.Equal(11520, detail.WidthTwips)
 
         Dim title = CType(rpt.Areas(0).Sections(0).ReportObjects(0), RMTextObject)
         Assert.Equal("Orders of {?Country}", title.DisplayName)
@@ -85,6 +86,10 @@ Public Class ObjectModelTests
         Dim colour = Assert.Single(amount.ConditionalFormulas)
         Assert.Equal("Color: if {Orders.Amount} < 0 then crRed", colour.prop & ": " & colour.formula)
         Assert.NotNull(amount.rptPartBookmark)
+        Assert.Same(detail, amount.parentSection)
+        Assert.False(amount.FontColor.Font.Equals(Nothing))
+        Dim heading = CType(rpt.Areas(1).Sections(0).ReportObjects(0), RMFieldHeadingObject)
+        Assert.Equal("Right", heading.textFormat.alignment)
 
         Assert.Equal({"Line", "Box"}, detail.ReportObjects.Skip(1).Select(Function(o) o.kind))
         Assert.Equal("Horizontal Line", detail.ReportObjects(1).DisplayName)
@@ -114,6 +119,41 @@ Public Class ObjectModelTests
         Assert.Equal("{Returns.Reason}", CType(reason, RMFieldObject).Field.formulaForm)
         ' A subreport shows no page footer.
         Assert.DoesNotContain(returns.Areas, Function(a) a.name = "PageFooterArea1")
+    End Sub
+
+    <Fact>
+    Public Sub EachServerListsItsOwnTablesAndTheSavedExportOptionsComeIn()
+        Dim rpt = New RMReport(DataFile("SalesStock.rpt"), False, False, False, False)
+        Assert.Equal({"sales.mdb: Orders", "stock.mdb: Products"},
+                     rpt.DBServers.Select(Function(s) s.serverName & ": " & String.Join(", ", s.database.tables.Select(Function(t) t.name))))
+        ' A report without XML formats still has its other saved options.
+        Assert.Empty(rpt.ExportFormats.XmlExportFormats)
+        Assert.Equal(",", rpt.ExportFormats.CharExportFormat.separator)
+        Assert.Equal(1.3, rpt.ExportFormats.DataOnlyExcelExportFormat.ConstantColWidth)
+        ' A grand total (a summary on no group) in a text.
+        Dim total = CType(rpt.Areas.Single(Function(a) a.name = "ReportFooterArea1").Sections(0).ReportObjects(0), RMTextObject)
+        Dim sum = CType(total.paragraphs(0).ParagraphElements(1).Field, RMSummaryField)
+        Assert.Equal("Sum {Orders.Amount}", sum.operation & " " & sum.summarized.formulaForm)
+        ' Only the XML format the default selection names is marked.
+        Assert.Equal({"Orders XML", "Orders XML for Excel - (Default)"}, Orders().ExportFormats.XmlExportFormats.Select(Function(f) f.name))
+    End Sub
+
+    <Fact>
+    Public Sub StatisticsHelperKeepsEveryByteAndFormatsTheEditTime()
+        Dim helper As New ExtractHelper
+        Dim designerFile = Path.GetTempFileName()
+        File.WriteAllBytes(designerFile, {&H31, &H2B, &H41, &H47, &H45, &H2D, &H32, &HE4})
+        Try
+            Assert.Equal("1+AGE-2" & ChrW(&HE4), helper.GetFileContents(designerFile))
+        Finally
+            File.Delete(designerFile)
+        End Try
+        ' 100 units of 7.158 minutes.
+        Assert.Equal("11:55:49", helper.ConvertTime(New String(Chr(0), 4) & Chr(100) & New String(Chr(0), 3), "T"))
+        ' An empty or short field holds no time or date.
+        Assert.Equal("", helper.ConvertTime("", "T"))
+        Assert.Equal("", helper.ConvertTime(Chr(0) & Chr(1), "T"))
+        Assert.Equal(#1/1/1970#, helper.ConvertDate(Chr(0) & Chr(1), "D"))
     End Sub
 
     <Fact>
