@@ -318,6 +318,7 @@ Public Class RMReport
         End If
 
         _totalDesignerHeight = totalY
+        rptClientDocTmp.Dispose()
 
     End Sub
 
@@ -347,28 +348,29 @@ Public Class RMReport
 
         If File.Exists(strPath + "\paramsfile.dat") Then
             Try
-                Dim objReader2 As New StreamReader(strPath + "\paramsfile.dat")
+                Using objReader2 As New StreamReader(strPath + "\paramsfile.dat")
 
-                ' Each line is expected as "server,user,password". A trailing comma is added so
-                ' the last value is also comma-terminated. The server match ignores case and
-                ' surrounding spaces, and the first matching line wins.
-                While objReader2.Peek() <> -1
-                    ParamString = objReader2.ReadLine
-                    ParamString = ParamString + ","
-                    intNext = InStr(intLout, ParamString, ",")
-                    server = UCase(Trim(Mid(ParamString, intLout, intNext - 1)))
-                    If server = UCase(rpt.DataSourceConnections.Item(0).ServerName) Then
-                        ' Each value runs from just after the previous comma up to the next one.
-                        ' For "srv,u1,p1," the user is taken from positions 5 to 6.
-                        intLout = intNext
-                        intNext = InStr(intLout + 1, ParamString, ",")
-                        user = Trim(Mid(ParamString, intLout + 1, intNext - intLout - 1))
-                        intLout = intNext
-                        intNext = InStr(intLout + 1, ParamString, ",")
-                        pass = Trim(Mid(ParamString, intLout + 1, intNext - intLout - 1))
-                        GoTo loopexit
-                    End If
-                End While
+                    ' Each line is expected as "server,user,password". A trailing comma is added so
+                    ' the last value is also comma-terminated. The server match ignores case and
+                    ' surrounding spaces, and the first matching line wins.
+                    While objReader2.Peek() <> -1
+                        ParamString = objReader2.ReadLine
+                        ParamString = ParamString + ","
+                        intNext = InStr(intLout, ParamString, ",")
+                        server = UCase(Trim(Mid(ParamString, intLout, intNext - 1)))
+                        If server = UCase(rpt.DataSourceConnections.Item(0).ServerName) Then
+                            ' Each value runs from just after the previous comma up to the next one.
+                            ' For "srv,u1,p1," the user is taken from positions 5 to 6.
+                            intLout = intNext
+                            intNext = InStr(intLout + 1, ParamString, ",")
+                            user = Trim(Mid(ParamString, intLout + 1, intNext - intLout - 1))
+                            intLout = intNext
+                            intNext = InStr(intLout + 1, ParamString, ",")
+                            pass = Trim(Mid(ParamString, intLout + 1, intNext - intLout - 1))
+                            GoTo loopexit
+                        End If
+                    End While
+                End Using
             Catch ex As Exception
                 Console.WriteLine(strPath & "\paramsfile.dat could not be read:")
                 Console.WriteLine(ex.Message)

@@ -97,6 +97,7 @@ Public Class RMSection
         Dim rptObj As CrystalDecisions.ReportAppServer.ReportDefModel.ISCRReportObject
         For i As Integer = 0 To totalReportObjects - 1
             rptObj = crSection.ReportObjects(i)
+            rmObj = Nothing
             With rptObj
                 ' Each object kind maps to its own model class. The subreport model is the only
                 ' one that also gets the client document.
@@ -127,9 +128,9 @@ Public Class RMSection
                     Case CrystalDecisions.ReportAppServer.ReportDefModel.CrReportObjectKindEnum.crReportObjectKindTextObject
                         rmObj = New RMTextObject(DirectCast(rptObj, CrystalDecisions.ReportAppServer.ReportDefModel.ISCRTextObject), rptObjCounter, Me, isDemo)
                 End Select
-                ' Objects are added in the order of the section's ReportObjects collection, one
-                ' entry per loop pass.
-                _ReportObjects.Add(rmObj)
+                ' Objects are added in the order of the section's ReportObjects collection; one of
+                ' an invalid or unhandled kind is left out.
+                If rmObj IsNot Nothing Then _ReportObjects.Add(rmObj)
             End With
         Next i
 
