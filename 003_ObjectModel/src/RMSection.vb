@@ -60,12 +60,13 @@ Public Class RMSection
                 _PageOrientation = LookupHelper.getPaperOrientation(.PageOrientation)
             End With
 
-            ' Height is kept both as converted inches for display and as raw twips, and the twips
-            ' value is what advances designerTop.
+            ' Height and width are kept both as converted inches for display and as raw twips, and
+            ' the height in twips is what advances designerTop.
             _height = Converter.toInches(.Height)
             _heightTwips = .Height
             _name = LookupHelper.getSectionName(crSection, parentArea, sectionNum, groupCounter)
             _width = Converter.toInches(.Width)
+            _widthTwips = .Width
 
             _Parent = parentRMArea
 
@@ -96,6 +97,7 @@ Public Class RMSection
         Dim rptObj As CrystalDecisions.ReportAppServer.ReportDefModel.ISCRReportObject
         For i As Integer = 0 To totalReportObjects - 1
             rptObj = crSection.ReportObjects(i)
+            rmObj = Nothing
             With rptObj
                 ' Each object kind maps to its own model class. The subreport model is the only
                 ' one that also gets the client document.
@@ -126,9 +128,9 @@ Public Class RMSection
                     Case CrystalDecisions.ReportAppServer.ReportDefModel.CrReportObjectKindEnum.crReportObjectKindTextObject
                         rmObj = New RMTextObject(DirectCast(rptObj, CrystalDecisions.ReportAppServer.ReportDefModel.ISCRTextObject), rptObjCounter, Me, isDemo)
                 End Select
-                ' Objects are added in the order of the section's ReportObjects collection, one
-                ' entry per loop pass.
-                _ReportObjects.Add(rmObj)
+                ' Objects are added in the order of the section's ReportObjects collection; one of
+                ' an invalid or unhandled kind is left out.
+                If rmObj IsNot Nothing Then _ReportObjects.Add(rmObj)
             End With
         Next i
 
