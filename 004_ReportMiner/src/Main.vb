@@ -235,53 +235,58 @@ Public Class Main
     ''' </summary>
     Public Shared Sub GetRMRegSettings()
         Dim rkApp As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Cynedex Group\Report Miner", True)
+        ' A key is closed even when a read throws.
+        Try
 
-        ' RptPath defaults to the executable's own path when the value is absent.
-        RMConfig.RptPath = rkApp.GetValue("RptPath", Application.ExecutablePath)
-        rkApp.Close()
-        rkApp = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Cynedex Group\Report Miner\Extract", True)
+            ' RptPath defaults to the executable's own path when the value is absent.
+            RMConfig.RptPath = rkApp.GetValue("RptPath", Application.ExecutablePath)
+            rkApp.Close()
+            rkApp = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Cynedex Group\Report Miner\Extract", True)
 
-        RMConfig.DocPath = rkApp.GetValue("DocPath", Application.StartupPath & "\Output\")
-        RMConfig.RmdPath = rkApp.GetValue("RMDPath", RMConfig.DocPath)
-        RMConfig.DBPath = rkApp.GetValue("DBPath", RMConfig.DocPath)
+            RMConfig.DocPath = rkApp.GetValue("DocPath", Application.StartupPath & "\Output\")
+            RMConfig.RmdPath = rkApp.GetValue("RMDPath", RMConfig.DocPath)
+            RMConfig.DBPath = rkApp.GetValue("DBPath", RMConfig.DocPath)
 
-        RMConfig.CreateRMDFile = rkApp.GetValue("CreateRMDFile", -1)
-        RMConfig.CreateWordDoc = rkApp.GetValue("CreateWordDocument", 0)
-        RMConfig.UpdateDB = rkApp.GetValue("UpdateDB", 0)
+            RMConfig.CreateRMDFile = rkApp.GetValue("CreateRMDFile", -1)
+            RMConfig.CreateWordDoc = rkApp.GetValue("CreateWordDocument", 0)
+            RMConfig.UpdateDB = rkApp.GetValue("UpdateDB", 0)
 
-        RMConfig.ShowTOC = rkApp.GetValue("ShowTOC", -1)
-        RMConfig.ShowRptSummary = rkApp.GetValue("ShowRptSummary", -1)
-        RMConfig.ShowLayout = rkApp.GetValue("ShowLayout", -1)
-        RMConfig.ShowHiddenSections = rkApp.GetValue("ShowHiddenSections", -1)
+            RMConfig.ShowTOC = rkApp.GetValue("ShowTOC", -1)
+            RMConfig.ShowRptSummary = rkApp.GetValue("ShowRptSummary", -1)
+            RMConfig.ShowLayout = rkApp.GetValue("ShowLayout", -1)
+            RMConfig.ShowHiddenSections = rkApp.GetValue("ShowHiddenSections", -1)
 
-        RMConfig.ShowTables = rkApp.GetValue("ShowTables", -1)
-        RMConfig.ShowDBCols = rkApp.GetValue("ShowDBCols", -1)
-        RMConfig.ShowFormulas = rkApp.GetValue("ShowFormula", -1)
-        RMConfig.ShowParmeters = rkApp.GetValue("ShowParameters", -1)
-        RMConfig.ShowGroups = rkApp.GetValue("ShowGroups", -1)
-        RMConfig.ShowSQL = rkApp.GetValue("ShowSQL", -1)
-        RMConfig.ShowSort = rkApp.GetValue("ShowSort", -1)
-        RMConfig.ShowPrinter = rkApp.GetValue("ShowPrinter", -1)
-        RMConfig.ShowExport = rkApp.GetValue("ShowExport", -1)
-        RMConfig.ShowAllValues = rkApp.GetValue("ShowAllValues", 0)
-        RMConfig.SummaryOnly = rkApp.GetValue("SummaryOnly", 0)
+            RMConfig.ShowTables = rkApp.GetValue("ShowTables", -1)
+            RMConfig.ShowDBCols = rkApp.GetValue("ShowDBCols", -1)
+            RMConfig.ShowFormulas = rkApp.GetValue("ShowFormula", -1)
+            RMConfig.ShowParmeters = rkApp.GetValue("ShowParameters", -1)
+            RMConfig.ShowGroups = rkApp.GetValue("ShowGroups", -1)
+            RMConfig.ShowSQL = rkApp.GetValue("ShowSQL", -1)
+            RMConfig.ShowSort = rkApp.GetValue("ShowSort", -1)
+            RMConfig.ShowPrinter = rkApp.GetValue("ShowPrinter", -1)
+            RMConfig.ShowExport = rkApp.GetValue("ShowExport", -1)
+            RMConfig.ShowAllValues = rkApp.GetValue("ShowAllValues", 0)
+            RMConfig.SummaryOnly = rkApp.GetValue("SummaryOnly", 0)
 
-        RMConfig.OutputTemplate = rkApp.GetValue("OutputTemplate", "Classic")
-        RMConfig.UseTemplate = rkApp.GetValue("UseTemplate", 0)
-        RMConfig.ReportOwner = rkApp.GetValue("ReportOwner", "")
+            RMConfig.OutputTemplate = rkApp.GetValue("OutputTemplate", "Classic")
+            RMConfig.UseTemplate = rkApp.GetValue("UseTemplate", 0)
+            RMConfig.ReportOwner = rkApp.GetValue("ReportOwner", "")
 
-        RMConfig.ShowTables = rkApp.GetValue("ShowTables", -1)
-        RMConfig.PromptForParameters = rkApp.GetValue("PromptForParameters", 0)
+            RMConfig.ShowTables = rkApp.GetValue("ShowTables", -1)
+            RMConfig.PromptForParameters = rkApp.GetValue("PromptForParameters", 0)
 
-        ' ShowOnlyUsed is always the inverse of ShowAllValues, using the VB flag convention of -1
-        ' for on and 0 for off.
-        If RMConfig.ShowAllValues = 0 Then
-            RMConfig.ShowOnlyUsed = -1
-        Else
-            RMConfig.ShowOnlyUsed = 0
-        End If
+            ' ShowOnlyUsed is always the inverse of ShowAllValues, using the VB flag convention of -1
+            ' for on and 0 for off.
+            If RMConfig.ShowAllValues = 0 Then
+                RMConfig.ShowOnlyUsed = -1
+            Else
+                RMConfig.ShowOnlyUsed = 0
+            End If
 
-        rkApp.Close()
+            rkApp.Close()
+        Finally
+            If rkApp IsNot Nothing Then rkApp.Close()
+        End Try
 
     End Sub
 

@@ -256,6 +256,7 @@ Public Class MainForm
 
         Dim rptProcess As New ReportDocument
         Dim rptDocument As New ReportDocument
+        Dim rptSelectionProcess As New ReportDocument
         Dim rptLogonInfo As New CrystalDecisions.Shared.TableLogOnInfo
         Dim rptDiscreteValue As New CrystalDecisions.Shared.ParameterDiscreteValue
         Dim paramCount As Integer
@@ -300,7 +301,6 @@ Public Class MainForm
             Catch ex As Exception
             End Try
 
-            Dim rptSelectionProcess As New ReportDocument
             Dim rptFldDef As CrystalDecisions.CrystalReports.Engine.FieldDefinition
 
             Dim seqTable As String
@@ -358,6 +358,7 @@ Public Class MainForm
             rptProcess.Close()
             rptProcess.Dispose()
             rptDocument.Dispose()
+            rptSelectionProcess.Dispose()
         End Try
 
     End Function
