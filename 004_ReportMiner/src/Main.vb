@@ -282,8 +282,6 @@ Public Class Main
             Else
                 RMConfig.ShowOnlyUsed = 0
             End If
-
-            rkApp.Close()
         Finally
             If rkApp IsNot Nothing Then rkApp.Close()
         End Try
