@@ -84,20 +84,18 @@ Public Class RichTextBoxExtended
         fr.rc = rc
         fr.rcPage = rcPage
 
-        Dim lpar As IntPtr = IntPtr.Zero
         ' A nonzero wParam makes the control draw the text, not only measure it.
-        lpar = New IntPtr(1)
+        Dim wParam As IntPtr = New IntPtr(1)
 
         ' // On "alloue de la mémoire" pour la structure 
         ' // qui sera envoyée par le SendMessage
-        lParam = IntPtr.Zero
         lParam = Marshal.AllocCoTaskMem(Marshal.SizeOf(fr))
         ' False because the block is freshly allocated and holds no old structure to free.
         Marshal.StructureToPtr(fr, lParam, False)
 
         ' The result is the index of the first character that did not fit, so a caller can
         ' pass it back as charFrom to continue on the next page.
-        res = SendMessage(Handle, EM_FORMATRANGE, lpar, lParam)
+        res = SendMessage(Handle, EM_FORMATRANGE, wParam, lParam)
 
         ' // On libère la mémoire allouée
         Marshal.FreeCoTaskMem(lParam)
