@@ -133,7 +133,7 @@ End Class
 Public Class GridRow
     Private _isSelected As Boolean
     Private _status As String
-    Private _rptTYpe As String
+    Private _rptType As String
     Private _rptFullPathFileName As String
     Private _rptFileName As String
     Private _wordOutputLink As String
@@ -213,10 +213,10 @@ Public Class GridRow
     'Represents the type of report this is.  Enumeration but stored as a string
     Public Property rptType() As String
         Get
-            Return _rptTYpe
+            Return _rptType
         End Get
         Set(ByVal value As String)
-            _rptTYpe = value
+            _rptType = value
         End Set
     End Property
     'Just the filename
