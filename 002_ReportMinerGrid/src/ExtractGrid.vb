@@ -16,7 +16,7 @@ Public Class ExtractGrid
             addReport(rptFileNames(i))
         Next
     End Sub
-    Public Sub addReports2(ByVal rptFileNames As List(Of String))
+    Public Sub addReports(ByVal rptFileNames As List(Of String))
         If rptFileNames Is Nothing OrElse rptFileNames.Count = 0 Then
             Exit Sub
         End If

@@ -466,7 +466,7 @@ Public Class MainForm
         End If
         rptFileList = RMFileHelper.GetFilesRecursive(startFolder)
         log.Debug(rptFileList.Count & " Reports loaded")
-        ReportMinerGrid1.addReports2(rptFileList)
+        ReportMinerGrid1.addReports(rptFileList)
 
     End Sub
 

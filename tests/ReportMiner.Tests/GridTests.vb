@@ -11,7 +11,7 @@ Public Class GridTests
     <Fact>
     Public Sub AddedReportsAreRowsNotProcessedWithTheirFileNames()
         grid.addReports({"C:\rpts\a.rpt", "/home/u/b.rpt"})
-        grid.addReports2(New List(Of String) From {"c.rpt"})
+        grid.addReports(New List(Of String) From {"c.rpt"})
         Assert.Equal({"a.rpt", "b.rpt", "c.rpt"}, grid.rows.Select(Function(r) r.rptFileName))
         Assert.All(grid.rows, Sub(r) Assert.Equal("Not Processed", r.status))
         Assert.All(grid.rows, Sub(r) Assert.True(r.isSelected))
