@@ -29,7 +29,7 @@ Public Class RMSummaryField
     End Sub
 
     Public Sub New(ByVal formulaForm As String, ByVal parentRpt As RMReport)
-        MyBase.New(formulaForm, LookupHelper.getFieldKind(5), Nothing)
+        MyBase.New(formulaForm, LookupHelper.getFieldKind(CrystalDecisions.ReportAppServer.DataDefModel.CrFieldKindEnum.crFieldKindSummaryField), Nothing)
         ' This expects a formula form such as "Sum of ({T.A}, {T.G})". The operation is the text
         ' before the first "(", with "of" removed and then trimmed, which gives "Sum". The first
         ' {...} is the summarized field, here {T.A}. The last {...} is the group field, here

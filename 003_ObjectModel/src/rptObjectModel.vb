@@ -560,7 +560,7 @@ Public MustInherit Class RMField
 	Public Sub New(ByVal crField As ISCRField)
 		With crField
 			Me._description = .Description
-			Me._displayName = .DisplayName(CType(5, CrFieldDisplayNameTypeEnum), CeLocale.ceLocaleUserDefault)
+			Me._displayName = .DisplayName(CrFieldDisplayNameTypeEnum.crFieldDisplayNameFormula, CeLocale.ceLocaleUserDefault)
 			Me._formulaForm = .FormulaForm
 			Me._headingText = .HeadingText
 			Me._isRecurring = .IsRecurring
