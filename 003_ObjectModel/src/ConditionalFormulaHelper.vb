@@ -220,7 +220,7 @@ Public Class ConditionalFormulaHelper
     Public Shared Function getGraphicLocationConditionalFormula(ByVal condFormula As ConditionFormula) As RMConditionalFormula
         ' Unlike the list functions, this has no empty check: an empty formula still yields an
         ' entry, and Nothing fails when .Text is read.
-        Return New RMConditionalFormula("Graphic Location", CType(condFormula, ISCRConditionFormula).Text)
+        Return New RMConditionalFormula("Graphic Location", condFormula.Text)
     End Function
 
 #End Region

@@ -148,7 +148,7 @@ Public Class RMArea
 
     Public Overrides Function ToString() As String
         ' This calls ToString on _VisibleRecordNumberPerPage, so it requires that value to be set.
-        Dim ttt As String = _name & _
+        Return _name & _
                             ", EnableClampPageFooter = " & _EnableClampPageFooter.ToString & _
                             ", EnableHideForDrillDown = " & _EnableHideForDrillDown.ToString & _
                             ", EnableKeepTogether = " & _EnableKeepTogether.ToString & _
@@ -158,6 +158,5 @@ Public Class RMArea
                             ", EnableResetPageNumberAfter = " & _EnableResetPageNumberAfter.ToString & _
                             ", EnableSuppress = " & _EnableSuppress.ToString & _
                             ", VisibleRecordNumberPerPage = " & _VisibleRecordNumberPerPage.ToString
-        Return ttt
     End Function
 End Class

@@ -698,9 +698,7 @@ Public Class RMFieldFactory
 #Region "Public Shared Methods"
 
 	Shared Public Function getField(ByVal crField As ISCRField, ByVal fieldCache As FieldCache, ByVal parentRpt As RMReport) As RMField
-		Dim field As RMField = Nothing
-
-		field = fieldCache.getField(crField)
+		Dim field As RMField = fieldCache.getField(crField)
 		If Not field Is Nothing Then Return field
 
 		' Unknown or unlisted kinds leave field Nothing. That result is returned to the caller and
@@ -728,9 +726,7 @@ Public Class RMFieldFactory
 	End Function
 
     Shared Public Function getField(ByVal field As FieldDefinition, ByVal fieldCache As FieldCache, ByVal parentRpt As RMReport) As RMField
-        Dim returnField As RMField = Nothing
-
-        returnField = fieldCache.getField(field.FormulaName)
+        Dim returnField As RMField = fieldCache.getField(field.FormulaName)
         If Not returnField Is Nothing Then Return returnField
 
 
@@ -745,9 +741,7 @@ Public Class RMFieldFactory
     End Function
 
 	Shared Public Function getField(ByVal formulaForm As String, ByVal fieldCache As FieldCache, ByVal dataDefController As DataDefController, ByVal parentRpt As RMReport) As RMField
-		Dim returnField As RMField = Nothing
-
-		returnField = fieldCache.getField(formulaForm)
+		Dim returnField As RMField = fieldCache.getField(formulaForm)
 		If Not returnField Is Nothing Then Return returnField
 
 		' A field the data definition knows is handed to the ISCRField overload, which does the
