@@ -197,19 +197,19 @@ Public Class RMReport
 
         ' build formula fields, limit to 3 if demo mode
 
-        Dim singlefields As CrystalDecisions.ReportAppServer.DataDefModel.Fields
-        singlefields = dataDefController.DataDefinition.FormulaFields
+        Dim crFormulaFields As CrystalDecisions.ReportAppServer.DataDefModel.Fields
+        crFormulaFields = dataDefController.DataDefinition.FormulaFields
         Dim lastvalue As String
-        Dim singlefield As CrystalDecisions.ReportAppServer.DataDefModel.ISCRField
-        Dim Field As CrystalDecisions.ReportAppServer.DataDefModel.ISCRField
-        Dim field2 As CrystalDecisions.ReportAppServer.DataDefModel.Fields
-        Dim field3 As CrystalDecisions.ReportAppServer.DataDefModel.Fields
-        Dim fields4 As CrystalDecisions.ReportAppServer.DataDefModel.Fields
-        Dim Field6 As CrystalDecisions.ReportAppServer.DataDefModel.ISCRSort
-        Dim Field7 As CrystalDecisions.ReportAppServer.DataDefModel.ISCRField
+        Dim crFormulaField As CrystalDecisions.ReportAppServer.DataDefModel.ISCRField
+        Dim crParamField As CrystalDecisions.ReportAppServer.DataDefModel.ISCRField
+        Dim crParamFields As CrystalDecisions.ReportAppServer.DataDefModel.Fields
+        Dim crResultFields As CrystalDecisions.ReportAppServer.DataDefModel.Fields
+        Dim crSummaryFields As CrystalDecisions.ReportAppServer.DataDefModel.Fields
+        Dim crSort As CrystalDecisions.ReportAppServer.DataDefModel.ISCRSort
+        Dim crSummaryField As CrystalDecisions.ReportAppServer.DataDefModel.ISCRField
 
 
-        i = singlefields.Count
+        i = crFormulaFields.Count
         ' In evaluation mode only the first three entries of each kind are read.
         If _isDemo And i > 3 Then
             i = 3
@@ -220,29 +220,29 @@ Public Class RMReport
                 log.Debug("  Extract Formula " & j)
             End If
 
-            singlefield = singlefields.Item(j)
-            _formulaFields.Add(getField(singlefield))
+            crFormulaField = crFormulaFields.Item(j)
+            _formulaFields.Add(getField(crFormulaField))
         Next j
 
         'get the parameter fields
-        field2 = dataDefController.DataDefinition.ParameterFields
+        crParamFields = dataDefController.DataDefinition.ParameterFields
         ' Skips a parameter only when its name equals the one just before it. Duplicates that are
         ' not adjacent are kept. The evaluation limit counts raw entries, duplicates included.
         lastvalue = ""
-        i = field2.Count
+        i = crParamFields.Count
         If _isDemo And i > 3 Then
             i = 3
         End If
         For j = 0 To i - 1
-            Field = CType(field2(j), CrystalDecisions.ReportAppServer.DataDefModel.ISCRField)
-            If lastvalue <> Field.Name Then
-                _parameterFields.Add(getField(Field))
+            crParamField = crParamFields(j)
+            If lastvalue <> crParamField.Name Then
+                _parameterFields.Add(getField(crParamField))
             End If
-            lastvalue = Field.Name
+            lastvalue = crParamField.Name
         Next
 
-        field3 = dataDefController.DataDefinition.ResultFields
-        For j = 0 To field3.Count - 1
+        crResultFields = dataDefController.DataDefinition.ResultFields
+        For j = 0 To crResultFields.Count - 1
         Next
 
         _groups = RMGroupFactory.getRMGroups(dataDefController.DataDefinition.Groups, dataDefController.DataDefinition.Sorts, Me)
@@ -253,22 +253,22 @@ Public Class RMReport
             i = 3
         End If
         For j = 0 To i - 1
-            Field6 = _dataDefController.DataDefinition.Sorts(j)
+            crSort = _dataDefController.DataDefinition.Sorts(j)
             ' A sort whose field is already a group field is part of that group, not a record
             ' sort.
-            If getGroupByField(Field6.SortField.FormulaForm) Is Nothing Then
-                RecordSortFields.Add(New RMSortField(Field6))
+            If getGroupByField(crSort.SortField.FormulaForm) Is Nothing Then
+                RecordSortFields.Add(New RMSortField(crSort))
             End If
         Next
         'get the summary fields on the report
-        fields4 = dataDefController.DataDefinition.SummaryFields
-        i = fields4.Count
+        crSummaryFields = dataDefController.DataDefinition.SummaryFields
+        i = crSummaryFields.Count
         If _isDemo And i > 3 Then
             i = 3
         End If
         For j = 0 To i - 1
-            Field7 = fields4.Item(j)
-            _summaryFields.Add(getField(Field7))
+            crSummaryField = crSummaryFields.Item(j)
+            _summaryFields.Add(getField(crSummaryField))
         Next j
         If Not isSubRpt Then
             Dim runningTotalFields As CrystalDecisions.CrystalReports.Engine.RunningTotalFieldDefinitions = rpt.DataDefinition.RunningTotalFields
@@ -294,19 +294,19 @@ Public Class RMReport
 
         Dim areaT As ReportDefModel.ISCRArea
         Dim areas As ReportDefModel.ISCRAreas = reportDefController.ReportDefinition.Areas
-        Dim curY As Integer = 0
-        Dim totalY As Integer = 0
-        Dim lastY As Integer = 1
-        Dim areaBG As ReportDefModel.ISCRArea = Nothing
+        Dim groupCounter As Integer = 0
+        Dim designerTop As Integer = 0
+        Dim rptObjCounter As Integer = 1
+        Dim pageFooterArea As ReportDefModel.ISCRArea = Nothing
         For i = 0 To areas.Count - 1 Step 1
             areaT = areas.Item(i)
             ' Overwritten on every pass, so this ends as the section count of the last area.
             _totalSections = areaT.Sections.Count
             ' The page footer is held back here so it can be added after all other areas.
             If areaT.Kind <> ReportDefModel.CrAreaSectionKindEnum.crAreaSectionKindPageFooter Then
-                _areas.Add(New RMArea(areaT, Me, curY, rptClientDoc, totalY, lastY, _isDemo))
+                _areas.Add(New RMArea(areaT, Me, groupCounter, rptClientDoc, designerTop, rptObjCounter, _isDemo))
             Else
-                areaBG = areaT
+                pageFooterArea = areaT
             End If
         Next
 
@@ -314,10 +314,10 @@ Public Class RMReport
         If Not isSubRpt Then
             ' For a main report the footer is appended last. For a subreport the page footer is
             ' not added at all.
-            _areas.Add(New RMArea(areaBG, Me, curY, rptClientDoc, totalY, lastY, _isDemo))
+            _areas.Add(New RMArea(pageFooterArea, Me, groupCounter, rptClientDoc, designerTop, rptObjCounter, _isDemo))
         End If
 
-        _totalDesignerHeight = totalY
+        _totalDesignerHeight = designerTop
         rptClientDocTmp.Dispose()
 
     End Sub
