@@ -680,19 +680,19 @@ loopexit:
         Dim recCount As Integer = 0
         Dim Chk As Integer
         Dim vIsTrueCAD As Integer
-        Dim temp As String = "3.0"
+        Dim crVersion As String = "3.0"
         Dim fileName As String = ""
         Dim editTime As String = ""
         Dim Seconds As Integer
-        Dim lEditTime As Long
-        Dim Tester As String
-        Dim Tester1 As String
+        Dim recordLength As Long
+        Dim lengthLowByte As String
+        Dim lengthHighByte As String
         Dim DataFld As String
         Dim strBuff As String
         Dim lngOffset As Long
         Dim intCnt As Long
         Dim CounterSize As Integer
-        Dim Buils As String = ""
+        Dim statsBlock As String = ""
         Dim eh As ExtractHelper
         Try
             eh = New ExtractHelper
@@ -720,37 +720,37 @@ loopexit:
             ' there is not numeric.
             recCount = -1
             If Mid(Stats, 112, 2) = Chr(&HFF) & Chr(&HFF) Then
-                temp = "8.5"
+                crVersion = "8.5"
             End If
 
             ' Each branch sets the label stored last in the statistics. Some branches also change
             ' the record marker and counter size. Two branches exit, leaving the empty statistics
             ' object.
             If Asc(Left(Stats, 1)) = 0 Then
-                temp = "3.0"
+                crVersion = "3.0"
                 Exit Sub
             ElseIf data = 8 And String.Compare(Left(Stats, 4), System.Convert.ToChar(&HD0) & System.Convert.ToChar(&HCF) & System.Convert.ToChar(&H11) & System.Convert.ToChar(&H0)) = 0 Then
-                temp = "9.0"
+                crVersion = "9.0"
                 strRECDG10 = Chr(&H1F) + Chr(&H0&) + Chr(&H0&) + Chr(&H0&)
                 data = InStr(Stats, System.Convert.ToChar(&H2) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&HE4) & System.Convert.ToChar(&H4) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&H0) & strRECDG10, 0, CompareMethod.Binary) + 12
                 data = InStr(Stats, System.Convert.ToChar(&H2) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&HE4) & System.Convert.ToChar(&H4) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&H1E) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&H0), CompareMethod.Binary)
-            ElseIf Chk = 0 And Not dataCustom = 8 And Not temp = "8.5" Then
-                temp = "12.0"
+            ElseIf Chk = 0 And Not dataCustom = 8 And Not crVersion = "8.5" Then
+                crVersion = "12.0"
                 CounterSize = 0
             ElseIf Chk = 0 And Not data = 8 Then
                 data = InStr(Stats, System.Convert.ToChar(&H3) & System.Convert.ToChar(&H99) & System.Convert.ToChar(&H9B) & System.Convert.ToChar(&H9B), CompareMethod.Binary)
 
                 If data = 0 Then
-                    temp = "9.0"
+                    crVersion = "9.0"
                     strRECDG10 = Chr(&H1F) + Chr(&H0&) + Chr(&H0&) + Chr(&H0&)
                     CounterSize = 0
                 Else
-                    temp = "7.0/8.0"
+                    crVersion = "7.0/8.0"
                 End If
             ElseIf Not (data = 8) Then
-                temp = "5.0/6.0"
+                crVersion = "5.0/6.0"
             Else
-                temp = "4.0"
+                crVersion = "4.0"
                 Exit Sub
             End If
             data = InStr(Stats, System.Convert.ToChar(&H2) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&HE4) & System.Convert.ToChar(&H4) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&H1E) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&H0) & System.Convert.ToChar(&H0), CompareMethod.Binary)
@@ -770,35 +770,35 @@ loopexit:
                 If data = 0 Then
                     ' Uses the second marker's position only when the first is absent. The working
                     ' window is capped at 32000 characters.
-                    Buils = Mid(Stats, Chk, 32000)
+                    statsBlock = Mid(Stats, Chk, 32000)
                 Else
-                    Buils = Mid(Stats, data, 32000)
+                    statsBlock = Mid(Stats, data, 32000)
                 End If
 
                 intCnt = 13
                 ' Walks eleven consecutive records starting at offset 13. Only records 6 and 7 are
                 ' decoded. The others are read only to advance the offset.
                 For Looper = 0 To 10
-                    Tester = Mid(Buils, intCnt, 1)
-                    Tester1 = Mid(Buils, intCnt + 1, 1)
-                    If Len(Tester) = 0 Or Len(Tester1) = 0 Then
-                        lEditTime = 0
-                    ElseIf Looper < 8 And IsNumeric(Asc(Tester)) And Asc(Tester1) < 2 Then
+                    lengthLowByte = Mid(statsBlock, intCnt, 1)
+                    lengthHighByte = Mid(statsBlock, intCnt + 1, 1)
+                    If Len(lengthLowByte) = 0 Or Len(lengthHighByte) = 0 Then
+                        recordLength = 0
+                    ElseIf Looper < 8 And IsNumeric(Asc(lengthLowByte)) And Asc(lengthHighByte) < 2 Then
                         ' The record length is a two-byte little-endian value whose high byte must
                         ' be 0 or 1. For bytes 5 and 1 the length is 5 + 1*256 = 261.
-                        lEditTime = Asc(Tester) + (Asc(Tester1) * 256)
+                        recordLength = Asc(lengthLowByte) + (Asc(lengthHighByte) * 256)
                     End If
                     ' Records 8 to 10 always advance as if four long, whatever their length bytes
                     ' say.
                     If Looper = 8 Or Looper = 9 Or Looper = 10 Then
-                        lEditTime = 4
+                        recordLength = 4
                     End If
                     If Looper <= 7 Then
                         Seconds = vIsTrueCAD
                     Else
                         Seconds = 1
                     End If
-                    DataFld = Mid(Buils, intCnt + 4, lEditTime * vIsTrueCAD)
+                    DataFld = Mid(statsBlock, intCnt + 4, recordLength * vIsTrueCAD)
                     If Looper = 6 Then
                         data = 1
                         strBuff = ""
@@ -824,15 +824,15 @@ loopexit:
                         fileName = strBuff
                     End If
                     If Looper = 7 Then
-                        DataFld = Mid(Buils, intCnt + 4, 200)
+                        DataFld = Mid(statsBlock, intCnt + 4, 200)
                         data = InStr(DataFld, "@")
 
                         lngOffset = intCnt
 
                         If vIsTrueCAD = 2 Then
-                            strBuff = eh.GetText(Buils, lngOffset, "RHU", 0, temp)
+                            strBuff = eh.GetText(statsBlock, lngOffset, "RHU", 0, crVersion)
                         Else
-                            strBuff = eh.GetText(Buils, lngOffset, "RH", 0, temp)
+                            strBuff = eh.GetText(statsBlock, lngOffset, "RH", 0, crVersion)
                         End If
 
                         If IsNumeric(strBuff) Then
@@ -846,36 +846,36 @@ loopexit:
                         ' edit time, then the modified date, last date and saved date, in that
                         ' order.
                         lngOffset = intCnt + 11
-                        If Mid(Buils, lngOffset + 1, 1) = "@" Then
+                        If Mid(statsBlock, lngOffset + 1, 1) = "@" Then
                             lngOffset = lngOffset + 4
-                        ElseIf Mid(Buils, lngOffset + 5, 1) = "@" Then
+                        ElseIf Mid(statsBlock, lngOffset + 5, 1) = "@" Then
                             lngOffset = lngOffset + 8
                         End If
 
-                        strBuff = eh.GetText(Buils, lngOffset, "F", 8, temp)
+                        strBuff = eh.GetText(statsBlock, lngOffset, "F", 8, crVersion)
                         editTime = eh.ConvertTime(strBuff, "T")
 
                         lngOffset = lngOffset + 12
 
-                        strBuff = eh.GetText(Buils, lngOffset, "F", 8, temp)
+                        strBuff = eh.GetText(statsBlock, lngOffset, "F", 8, crVersion)
                         modDate = eh.ConvertDate(strBuff, "D")
 
                         lngOffset = lngOffset + 12
 
-                        strBuff = eh.GetText(Buils, lngOffset, "F", 8, temp)
+                        strBuff = eh.GetText(statsBlock, lngOffset, "F", 8, crVersion)
                         lastDate = eh.ConvertDate(strBuff, "D")
 
                         lngOffset = lngOffset + 12
 
-                        strBuff = eh.GetText(Buils, lngOffset, "F", 8, temp)
+                        strBuff = eh.GetText(statsBlock, lngOffset, "F", 8, crVersion)
                         savedDate = eh.ConvertDate(strBuff, "D")
                     End If
                     If vIsTrueCAD = 1 Then
                         ' The next record starts after the data plus 8 characters of header and
                         ' length.
-                        intCnt = intCnt + lEditTime + 8
+                        intCnt = intCnt + recordLength + 8
                     Else
-                        intCnt = intCnt + (lEditTime * 2) + 8
+                        intCnt = intCnt + (recordLength * 2) + 8
                     End If
                     ' Rounds the 1-based offset up to a multiple of 4. For example, 26 has (26-1)
                     ' Mod 4 = 1, so it moves to 29.
@@ -889,6 +889,6 @@ loopexit:
         End Try
         ' Only reached when no early exit happened. It replaces the empty object with the values
         ' read so far.
-        _statistics = New RMStatistics(fileName, recCount, editTime, modDate, savedDate, lastDate, temp)
+        _statistics = New RMStatistics(fileName, recCount, editTime, modDate, savedDate, lastDate, crVersion)
     End Sub
 End Class
