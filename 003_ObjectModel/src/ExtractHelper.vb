@@ -115,11 +115,11 @@ Public Class ExtractHelper
         fullNumber = DatePart + TimePart
 
         If sType = "D" Then
-            Dim aHours As Double
+            Dim aSeconds As Double
 
             outDur = CLng((fullNumber - 2.7111945E+07))
-            aHours = Int(outDur * 7.1582788228988 * 60 + 0.5)
-            FullDate = DateAdd("s", aHours, CStr(DateSerial(1970, 1, 1)) + " 00:06:05")
+            aSeconds = Int(outDur * 7.1582788228988 * 60 + 0.5)
+            FullDate = DateAdd("s", aSeconds, CStr(DateSerial(1970, 1, 1)) + " 00:06:05")
 
             ConvertDate = FullDate
 
@@ -135,7 +135,7 @@ Public Class ExtractHelper
         Dim TimePart As Double
 
         Dim FullDate As Date
-        Dim outDur, outSec, outTime As Long
+        Dim outDur, outMin, outSec As Long
         Dim outHour As Long
 
         ' A field shorter than four characters holds no time.
@@ -159,8 +159,8 @@ Public Class ExtractHelper
         If sType = "D" Then
         Else
             FullDate = Date.FromOADate(fullNumber * 7.1582788228988 / 1440)
-            outSec = Minute(FullDate)
-            outTime = Second(FullDate)
+            outMin = Minute(FullDate)
+            outSec = Second(FullDate)
 
             ' Whole hours come from DatePart alone, while minutes come from FullDate, which
             ' includes TimePart.
@@ -168,7 +168,7 @@ Public Class ExtractHelper
 
             sHours = Format(outHour, "###00") + ":" + Format(FullDate, "mm:ss")
 
-            outDur = outHour * 60 + outSec
+            outDur = outHour * 60 + outMin
 
         End If
 
