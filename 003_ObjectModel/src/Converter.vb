@@ -21,7 +21,7 @@ Public Class Converter
 
 
         Dim oValue As Long = CLng(oleColorInt)
-        Dim RBGhex As String
+        Dim BGRkey As String
         Dim Red As Long
         Dim Green As Long
         Dim Blue As Long
@@ -30,8 +30,8 @@ Public Class Converter
         Green = oValue \ &H100 And &HFF&
         Red = oValue And &HFF&
         ' The key is built in blue, green, red order, and every Case string uses that same order.
-        RBGhex = Chr(Blue) & Chr(Green) & Chr(Red)
-        Select Case RBGhex
+        BGRkey = Chr(Blue) & Chr(Green) & Chr(Red)
+        Select Case BGRkey
             Case Chr(0) & Chr(0) & Chr(0)
                 Return "Black"
             Case Chr(0) & Chr(0) & Chr(128)

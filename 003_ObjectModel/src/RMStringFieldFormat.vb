@@ -11,7 +11,7 @@ Public Class RMStringFieldFormat
     Private _CharacterSpacing As Integer
     Private _EnableWordWrap As Boolean
     Private _IndentAndSpacingFormat As RMIndentAndSpacingFormat
-    Private _TextFormating As String
+    Private _TextFormatting As String
     Private _TextFormat As RMTextFormat
 
     Public Sub New(ByVal crStringFieldFormat As CrystalDecisions.ReportAppServer.ReportDefModel.ISCRStringFieldFormat)
@@ -19,7 +19,7 @@ Public Class RMStringFieldFormat
             _CharacterSpacing = .CharacterSpacing
             _EnableWordWrap = .EnableWordWrap
             _IndentAndSpacingFormat = New RMIndentAndSpacingFormat(.IndentAndSpacingFormat)
-            _TextFormating = LookupHelper.getTextFormat(.TextFormat)
+            _TextFormatting = LookupHelper.getTextFormat(.TextFormat)
             ' Reading order is turned into its integer value and then into a string for
             ' LookupHelper.getReadingOrder. Alignment is passed as Nothing, so
             ' RMTextFormat.ToString prints nothing for it.
@@ -48,7 +48,7 @@ Public Class RMStringFieldFormat
 
     Public ReadOnly Property TextFormatting() As String
         Get
-            Return _TextFormating
+            Return _TextFormatting
         End Get
     End Property
 
@@ -66,7 +66,7 @@ Public Class RMStringFieldFormat
     Public Overrides Function ToString() As String
         Return "Character Spacing = " & _CharacterSpacing & ", " & _
                "Enable Word Wrap = " & _EnableWordWrap & ", " & _
-               "Text Formatting = " & _TextFormating
+               "Text Formatting = " & _TextFormatting
     End Function
 
 End Class

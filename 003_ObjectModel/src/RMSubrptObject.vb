@@ -13,12 +13,12 @@ Public Class RMSubrptObject
     Private _subRpt As RMReport = Nothing
     Private _SubreportLinks As New List(Of RMSubRptLink)
 
-    Public Sub New(ByVal crSuprptObject As ISCRSubreportObject, ByVal rptClientDoc As ISCDReportClientDocument, ByRef rptObjCounter As Integer, ByVal parentSection As RMSection, isDemo As Integer)
+    Public Sub New(ByVal crSubrptObject As ISCRSubreportObject, ByVal rptClientDoc As ISCDReportClientDocument, ByRef rptObjCounter As Integer, ByVal parentSection As RMSection, isDemo As Integer)
         ' The base constructor sets _displayName to the object name; it is replaced by the
         ' subreport name below.
-        MyBase.New(crSuprptObject, rptObjCounter, parentSection, isDemo)
+        MyBase.New(crSubrptObject, rptObjCounter, parentSection, isDemo)
 
-        With crSuprptObject
+        With crSubrptObject
             _SubreportName = .SubreportName
             _displayName = .SubreportName
             Dim subRptClientDoc As SubreportClientDocument = Nothing

@@ -39,9 +39,9 @@ Public Class RMTextObject
             Next
 
             'see if the font size/alignment is mixed inside of this text object
-            Dim crAlignmnt As String = _paragraphs(0).Alignment
-            Dim crColor As String = _paragraphs.Item(0).FontColor.Color
-            Dim crFont As RMFont = _paragraphs.Item(0).FontColor.Font
+            Dim firstAlignment As String = _paragraphs(0).Alignment
+            Dim firstColor As String = _paragraphs.Item(0).FontColor.Color
+            Dim firstFont As RMFont = _paragraphs.Item(0).FontColor.Font
             'If the text object contains at least 4 paragraphs, then pass rule if
             'the first 3 paragraphs meets the requirements we specified
             Dim paraCount As Integer = _paragraphs.Count
@@ -54,18 +54,18 @@ Public Class RMTextObject
                 Dim para As RMParagraph = _paragraphs(i)
                 ' An alignment mismatch exits before the element checks, so
                 ' _containsMultipleTextFonts can stay False for that object.
-                If Not para.Alignment.Equals(crAlignmnt) Then
+                If Not para.Alignment.Equals(firstAlignment) Then
                     _containsMultipleFonts = True
                     Exit For
                 End If
                 For Each pEl As RMParagraphElement In para.ParagraphElements
                     ' This check includes field elements; the one below looks only at elements
                     ' without a field.
-                    If Not pEl.FontColor.Font.Equals(crFont) Or Not pEl.FontColor.Color.Equals(crColor) Then
+                    If Not pEl.FontColor.Font.Equals(firstFont) Or Not pEl.FontColor.Color.Equals(firstColor) Then
                         _containsMultipleFonts = True
                     End If
                     If pEl.Field Is Nothing Then
-                        If Not pEl.FontColor.Font.Equals(crFont) Or Not pEl.FontColor.Color.Equals(crColor) Then
+                        If Not pEl.FontColor.Font.Equals(firstFont) Or Not pEl.FontColor.Color.Equals(firstColor) Then
                             _containsMultipleTextFonts = True
                         End If
                     End If
