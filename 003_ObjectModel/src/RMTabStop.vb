@@ -26,12 +26,12 @@ Public Class RMTabStop
 
 #Region "public interface"
 
-    Public ReadOnly Property _AlignmentProperty() As String
+    Public ReadOnly Property Alignment() As String
         Get
             Return _Alignment
         End Get
     End Property
-    Public ReadOnly Property _XOffsetProperty() As Integer
+    Public ReadOnly Property XOffset() As Integer
         Get
             Return _XOffset
         End Get
