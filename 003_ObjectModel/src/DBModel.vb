@@ -593,15 +593,14 @@ Inherits RMExportFormat
 
 Dim _startPageNum As Integer
 Dim _endPageNum As Integer
-Dim _insertPageNum As Boolean
+Dim _insertPageBreaks As Boolean
 
 
 Public Sub New(ByVal editRTFFormat As EditableRTFExportFormatOptions)
     With editRTFFormat
         _startPageNum = .StartPageNumber
         _endPageNum = .EndPageNumber
-        ' insertPageNum carries the InsertPageBreaks option, not a page number.
-        _insertPageNum = .InsertPageBreaks
+        _insertPageBreaks = .InsertPageBreaks
     End With
 End Sub
 
@@ -611,9 +610,9 @@ Public ReadOnly Property endPageNum() As Integer
     End Get
 End Property
 
-Public ReadOnly Property insertPageNum() As Boolean
+Public ReadOnly Property insertPageBreaks() As Boolean
     Get
-        Return _insertPageNum
+        Return _insertPageBreaks
     End Get
 End Property
 

@@ -326,7 +326,7 @@ Public MustInherit Class ReportWriter
             With exportFormats.RtfExportFormat
                 writeText("Start Page Number = " & .startPageNum)
                 writeText("End Page Number = " & .endPageNum)
-                writeText("Insert Page Breaks = " & .insertPageNum)
+                writeText("Insert Page Breaks = " & .insertPageBreaks)
                 writeText("")
             End With
         End If
