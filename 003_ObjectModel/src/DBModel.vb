@@ -427,8 +427,8 @@ Inherits RMExportFormat
 
 Dim _delimiter As String
 Dim _exportMode As String
-Dim _groupSelectionsOption As String
-Dim _reportSelectionsOption As String
+Dim _groupSectionsOption As String
+Dim _reportSectionsOption As String
 Dim _separator As String
 
 Public Sub New(ByVal charSep As CharacterSeparatedValuesExportFormatOptions)
@@ -437,8 +437,8 @@ Public Sub New(ByVal charSep As CharacterSeparatedValuesExportFormatOptions)
         _exportMode = LookupHelper.getExportMode(.ExportMode)
         ' Both the group and the report sections options go through the same
         ' getExportSectionsOption lookup.
-        _groupSelectionsOption = LookupHelper.getExportSectionsOption(.GroupSectionsOption)
-        _reportSelectionsOption = LookupHelper.getExportSectionsOption(.ReportSectionsOption)
+        _groupSectionsOption = LookupHelper.getExportSectionsOption(.GroupSectionsOption)
+        _reportSectionsOption = LookupHelper.getExportSectionsOption(.ReportSectionsOption)
         _separator = .Separator
     End With
 End Sub
@@ -455,15 +455,15 @@ Public ReadOnly Property exportMode() As String
     End Get
 End Property
 
-Public ReadOnly Property groupSelectionsOption() As String
+Public ReadOnly Property groupSectionsOption() As String
     Get
-        Return _groupSelectionsOption
+        Return _groupSectionsOption
     End Get
 End Property
 
-Public ReadOnly Property reportSelectionsOption() As String
+Public ReadOnly Property reportSectionsOption() As String
     Get
-        Return _reportSelectionsOption
+        Return _reportSectionsOption
     End Get
 End Property
 

@@ -313,8 +313,8 @@ Public MustInherit Class ReportWriter
             With exportFormats.CharExportFormat
                 writeText("Delimeter = " & .delimiter)
                 writeText("Export Mode = " & .exportMode)
-                writeText("Group Sections Option = " & .groupSelectionsOption)
-                writeText("Report Sections Option = " & .reportSelectionsOption)
+                writeText("Group Sections Option = " & .groupSectionsOption)
+                writeText("Report Sections Option = " & .reportSectionsOption)
                 writeText("Separator = " & .separator)
                 writeText("")
             End With
