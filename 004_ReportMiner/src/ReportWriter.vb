@@ -313,8 +313,8 @@ Public MustInherit Class ReportWriter
             With exportFormats.CharExportFormat
                 writeText("Delimeter = " & .delimiter)
                 writeText("Export Mode = " & .exportMode)
-                writeText("Group Sections Option = " & .groupSelectionsOption)
-                writeText("Report Sections Option = " & .reportSelectionsOption)
+                writeText("Group Sections Option = " & .groupSectionsOption)
+                writeText("Report Sections Option = " & .reportSectionsOption)
                 writeText("Separator = " & .separator)
                 writeText("")
             End With
@@ -326,7 +326,7 @@ Public MustInherit Class ReportWriter
             With exportFormats.RtfExportFormat
                 writeText("Start Page Number = " & .startPageNum)
                 writeText("End Page Number = " & .endPageNum)
-                writeText("Insert Page Breaks = " & .insertPageNum)
+                writeText("Insert Page Breaks = " & .insertPageBreaks)
                 writeText("")
             End With
         End If
