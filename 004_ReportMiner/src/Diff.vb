@@ -2005,7 +2005,7 @@ err_getDiffItem:
             compareFormulas(rmSR1, rmSR2, diffFormI)
         End If
 
-        If RMConfig.ShowParmeters <> False Then
+        If RMConfig.ShowParameters <> False Then
             log.Debug(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString & " - compare parameters")
             compareParameters(rmSR1, rmSR2, diffFormI)
         End If

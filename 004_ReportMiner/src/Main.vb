@@ -97,7 +97,7 @@ Public Class Main
                             RMConfig.ShowFormulas = r.Value
                         Case "SHOWPARAMETERS"
                             r.Read()
-                            RMConfig.ShowParmeters = r.Value
+                            RMConfig.ShowParameters = r.Value
                         Case "SHOWGROUPS"
                             r.Read()
                             RMConfig.ShowGroups = r.Value
@@ -201,7 +201,7 @@ Public Class Main
         RMConfig.ShowTables = -1
         RMConfig.ShowDBCols = -1
         RMConfig.ShowFormulas = -1
-        RMConfig.ShowParmeters = -1
+        RMConfig.ShowParameters = -1
         RMConfig.ShowGroups = -1
         RMConfig.ShowSQL = 0
         RMConfig.ShowSort = -1
@@ -259,7 +259,7 @@ Public Class Main
             RMConfig.ShowTables = rkApp.GetValue("ShowTables", -1)
             RMConfig.ShowDBCols = rkApp.GetValue("ShowDBCols", -1)
             RMConfig.ShowFormulas = rkApp.GetValue("ShowFormula", -1)
-            RMConfig.ShowParmeters = rkApp.GetValue("ShowParameters", -1)
+            RMConfig.ShowParameters = rkApp.GetValue("ShowParameters", -1)
             RMConfig.ShowGroups = rkApp.GetValue("ShowGroups", -1)
             RMConfig.ShowSQL = rkApp.GetValue("ShowSQL", -1)
             RMConfig.ShowSort = rkApp.GetValue("ShowSort", -1)
@@ -326,7 +326,7 @@ Public Class Main
         rkExtract.SetValue("ShowTables", RMConfig.ShowTables)
         rkExtract.SetValue("ShowDBCols", RMConfig.ShowDBCols)
         rkExtract.SetValue("ShowFormula", RMConfig.ShowFormulas)
-        rkExtract.SetValue("ShowParameters", RMConfig.ShowParmeters)
+        rkExtract.SetValue("ShowParameters", RMConfig.ShowParameters)
         rkExtract.SetValue("ShowGroups", RMConfig.ShowGroups)
         rkExtract.SetValue("ShowSQL", RMConfig.ShowSQL)
         rkExtract.SetValue("ShowSort", RMConfig.ShowSort)
@@ -388,7 +388,7 @@ Public Class Main
         w.WriteElementString("ShowTables", RMConfig.ShowTables)
         w.WriteElementString("ShowDBCols", RMConfig.ShowDBCols)
         w.WriteElementString("ShowFormula", RMConfig.ShowFormulas)
-        w.WriteElementString("ShowParameters", RMConfig.ShowParmeters)
+        w.WriteElementString("ShowParameters", RMConfig.ShowParameters)
         w.WriteElementString("ShowGroups", RMConfig.ShowGroups)
         w.WriteElementString("ShowSQL", RMConfig.ShowSQL)
         w.WriteElementString("ShowSort", RMConfig.ShowSort)

@@ -30,7 +30,7 @@ Friend Class RMConfig
     Private Shared _ShowTables As Integer
     Private Shared _ShowDBCols As Integer
     Private Shared _ShowFormulas As Integer
-    Private Shared _ShowParmeters As Integer
+    Private Shared _ShowParameters As Integer
     Private Shared _ShowGroups As Integer
     Private Shared _ShowSQL As Integer
     Private Shared _ShowSort As Integer
@@ -170,12 +170,12 @@ Friend Class RMConfig
             _ShowFormulas = value
         End Set
     End Property
-    Public Shared Property ShowParmeters()
+    Public Shared Property ShowParameters()
         Get
-            Return _ShowParmeters
+            Return _ShowParameters
         End Get
         Set(ByVal value)
-            _ShowParmeters = value
+            _ShowParameters = value
         End Set
     End Property
     Public Shared Property ShowGroups()

@@ -97,7 +97,7 @@ Public Class RMSettings
             End If
         End If
 
-        If RMConfig.ShowParmeters = 0 Then
+        If RMConfig.ShowParameters = 0 Then
             chkParameters.Checked = False
         Else
             chkParameters.Checked = True
@@ -393,7 +393,7 @@ Public Class RMSettings
     End Sub
 
     Private Sub chkParameters_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkParameters.CheckedChanged
-        RMConfig.ShowParmeters = chkParameters.Checked
+        RMConfig.ShowParameters = chkParameters.Checked
     End Sub
 
     Private Sub chkGroups_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkGroups.CheckedChanged

@@ -17,7 +17,7 @@ Public Class DiffTests
     ' and returns the Diff window it shows; no message box may come up on the way.
     Private Shared Function Compare(ByVal file1 As String, ByVal file2 As String) As DiffForm
         RMConfig.ShowFormulas = -1
-        RMConfig.ShowParmeters = -1
+        RMConfig.ShowParameters = -1
         RMConfig.ShowGroups = -1
         RMConfig.ShowSort = -1
         RMConfig.ShowTables = -1
