@@ -507,7 +507,7 @@ Public Class Diff
                                  ByRef rowNum1 As Long, _
                                  ByRef rowNum2 As Long, _
                                  ByVal diffIndicator As String, _
-                                 ByVal difffromI As DiffForm, _
+                                 ByVal diffFormI As DiffForm, _
                                  Optional ByVal textFileNum As Long = 1)
 
         Dim regex As Regex

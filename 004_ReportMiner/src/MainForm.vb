@@ -49,7 +49,7 @@ Public Class MainForm
         Extract.extract(ReportMinerGrid1.rows)
     End Sub
 
-    Private Sub btnEdit_oClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEdit.Click
+    Private Sub btnEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEdit.Click
         'edit
         ReportMinerGrid1.updateRpt()
     End Sub

@@ -477,17 +477,17 @@ Public MustInherit Class ReportWriter
     ''' <summary>
     ''' The Name column joins the formula form and its type as "form (type)".
     ''' </summary>
-    Protected Sub writeFormulaFields(ByVal forumlaFields As List(Of RMFormulaField))
+    Protected Sub writeFormulaFields(ByVal formulaFields As List(Of RMFormulaField))
         Dim j As Integer
 
-        If forumlaFields Is Nothing Or forumlaFields.Count = 0 Then Exit Sub
+        If formulaFields Is Nothing Or formulaFields.Count = 0 Then Exit Sub
 
         writeSecondLevelHeader("User Formulas")
-        setColumnLayout("User Formulas", forumlaFields.Count + 1, New String() {"Name", "Definition"})
+        setColumnLayout("User Formulas", formulaFields.Count + 1, New String() {"Name", "Definition"})
 
         Dim thisField As RMFormulaField
-        For j = 0 To forumlaFields.Count - 1
-            thisField = forumlaFields.Item(j)
+        For j = 0 To formulaFields.Count - 1
+            thisField = formulaFields.Item(j)
             writeColumnData("User Formulas", New String() {thisField.formulaForm & " (" & thisField.type & ")", thisField.text}, j + 1)
         Next
 
