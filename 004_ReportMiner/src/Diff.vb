@@ -511,7 +511,7 @@ Public Class Diff
                                  Optional ByVal textFileNum As Long = 1)
 
         Dim regex As Regex
-        Dim dsecSplitLines As Long
+        Dim lineBreakCount As Long
         Dim i As Long
         Dim lines() As String
 
@@ -520,9 +520,9 @@ Public Class Diff
         End If
 
         regex = New Regex(vbCrLf, RegexOptions.IgnoreCase)
-        dsecSplitLines = regex.Matches(text).Count
+        lineBreakCount = regex.Matches(text).Count
 
-        If text <> "" And dsecSplitLines = 0 Then
+        If text <> "" And lineBreakCount = 0 Then
             writeRowPrefix(rtb, rowNum1, rowNum2, diffIndicator, insertType, textFileNum)
             setRtbStyle(rtb, insertType, textFileNum)
             rtb.SelectedText = text & vbLf
@@ -560,18 +560,18 @@ Public Class Diff
 
         Dim lastbold, lastitalic, laststrikeout, cr As Boolean
         Dim lines() As String
-        Dim dsecSplitLines As Long
+        Dim lineBreakCount As Long
         Dim lineCount As Long
 
         ' *** return value for linecount displayed
         lineCount = 0
 
         regex = New Regex(vbCrLf, RegexOptions.IgnoreCase)
-        dsecSplitLines = regex.Matches(text).Count
+        lineBreakCount = regex.Matches(text).Count
 
         ' Only CR LF pairs split the text; a bare LF stays in one row. Empty text goes to the
         ' split branch, where Split returns one empty element, so one row is still written.
-        If text <> "" And dsecSplitLines = 0 Then
+        If text <> "" And lineBreakCount = 0 Then
             With grid
                 .Rows.Add(diffIndicator, getRowNumber(rowNum1), getRowNumber(rowNum2), vbTab & text)
             End With

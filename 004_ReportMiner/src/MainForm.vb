@@ -36,8 +36,8 @@ Public Class MainForm
     Friend Shared logLevel As String
     Private Sub addRpt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles addRpt.Click
         'Add reports to other list
-        Dim ofd As DialogResult = OpenFileDialog1.ShowDialog()
-        If ofd = DialogResult.OK Then
+        Dim result As DialogResult = OpenFileDialog1.ShowDialog()
+        If result = DialogResult.OK Then
             ReportMinerGrid1.addReports(OpenFileDialog1.FileNames)
             log.Debug("Reports loaded-" & System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString)
         End If
@@ -494,11 +494,11 @@ Public Class MainForm
     ''' log4net Hierarchy, or the assignment to hier throws.
     ''' </summary>
     Private Sub ChangeLogLevel(ByVal newloglevel As String)
-        Dim xx As log4net.Repository.ILoggerRepository()
+        Dim repositories As log4net.Repository.ILoggerRepository()
         Dim hier As log4net.Repository.Hierarchy.Hierarchy
-        Dim FileLogger2 As log4net.Repository.Hierarchy.Logger
-        xx = log4net.LogManager.GetAllRepositories()
-        For Each r As log4net.Repository.ILoggerRepository In xx
+        Dim rootLogger As log4net.Repository.Hierarchy.Logger
+        repositories = log4net.LogManager.GetAllRepositories()
+        For Each r As log4net.Repository.ILoggerRepository In repositories
             r.Threshold = r.LevelMap("DEBUG")
             hier = r
             Dim loggers As log4net.Core.ILogger() = hier.GetCurrentLoggers()
@@ -507,8 +507,8 @@ Public Class MainForm
             Next
         Next
         hier = log4net.LogManager.GetRepository()
-        FileLogger2 = hier.Root
-        FileLogger2.Level = hier.LevelMap(newloglevel)
+        rootLogger = hier.Root
+        rootLogger.Level = hier.LevelMap(newloglevel)
 
 
     End Sub

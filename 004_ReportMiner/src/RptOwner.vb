@@ -14,7 +14,7 @@ Public Class RptOwner
 
     Private Sub RptOwner_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim mAM As New dbCreator
+        Dim dbcreate As New dbCreator
 
         setRptOwnerModifyControlsVisibility(False)
 
@@ -24,7 +24,7 @@ Public Class RptOwner
 
         ' The schema upgrade runs on every load, so owners are read from an up-to-date schema. On
         ' first use, when the file is missing, it creates the database from the shell file.
-        mAM.UpdateRptDatabaseSchema(dbPath)
+        dbcreate.UpdateRptDatabaseSchema(dbPath)
         refreshReportOwners()
 
     End Sub

@@ -521,12 +521,12 @@ Public Class databaseWriter : Inherits ReportWriter
     ''' </summary>
     Private Sub fillDatabaseTablesTable(ByVal RptServerId As Long, ByVal table As RMTable)
         If log.IsDebugEnabled() Then log.Debug("Writing DB tables data")
-        Dim tableName As String
+        Dim sqlstr As String
         With table
             getNextTableId()
 
             ' descriptivename receives description and location receives tableAlias.
-            tableName = "insert into tables (Report_Id, server_id, table_id, " _
+            sqlstr = "insert into tables (Report_Id, server_id, table_id, " _
             & " descriptivename,  name, location) values (" _
             & report_id & ", " _
             & RptServerId & ", " _
@@ -535,7 +535,7 @@ Public Class databaseWriter : Inherits ReportWriter
             & formatString(.name) & ", " _
             & formatString(.tableAlias) _
             & ")"
-            rmCmd.CommandText = tableName
+            rmCmd.CommandText = sqlstr
             rmCmd.Execute(, , CommandTypeEnum.adCmdText)
 
             If log.IsDebugEnabled() Then log.Debug("Writing DB DatabaseFields data for " & table.name)
