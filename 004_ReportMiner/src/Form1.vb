@@ -94,9 +94,7 @@ Public Class Form1
     Private Sub loadRemoteReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles loadRemoteReport.Click
         Try
 
-            Dim myReport As ReportDocument = rptAppServer.getReport(rasRpts.Text)
-
-            report = myReport
+            report = rptAppServer.getReport(rasRpts.Text)
 
             displayReportInfo()
 

@@ -187,7 +187,6 @@ Public Class MainForm
         Dim latestVersion As String = ""
         Dim curVersion As String
         Dim httpDownloadFileSize As Object
-        Dim zip As String
         curVersion = String.Format("{0}", My.Application.Info.Version.ToString)
         Dim WC As New System.Net.WebClient
         Dim address As New Uri("http://www.vendor.example/downloads/latestVersion-RM5.txt")
@@ -211,8 +210,7 @@ Public Class MainForm
             Dim iRead As Integer
             iRead = sread.Read(cBlock, 0, httpDownloadFileSize)
             If iRead > 0 Then
-                zip = New [String](cBlock, 0, iRead)
-                latestVersion = zip
+                latestVersion = New [String](cBlock, 0, iRead)
             End If
             If log.IsDebugEnabled Then log.Debug("current version is: " & curVersion & " and available version is :" & latestVersion)
             sread.Close()

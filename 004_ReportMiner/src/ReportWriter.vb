@@ -944,7 +944,7 @@ Public MustInherit Class ReportWriter
         For linkCounter = 0 To subRptObject.SubReportLinks.Count - 1
             thisSubRptLink = subRptObject.SubReportLinks(linkCounter)
             With thisSubRptLink
-                writeColumnData("Links", New String() {.LinkedParameterName, .MainReportFieldName, .SubreportFieldName}, CInt(linkCounter + 1))
+                writeColumnData("Links", New String() {.LinkedParameterName, .MainReportFieldName, .SubreportFieldName}, linkCounter + 1)
             End With
         Next
 
