@@ -701,14 +701,14 @@ Public Class Diff
         Dim lastShowNo1RowNum = file1RowNum
         Dim lastShowNo2RowNum = file2RowNum
 
-        Dim lastdRowNum1 = g1f1RowNum
-        Dim lastdRowNum2 = g1f2RowNum
+        Dim grd1DiffRowNum1 = g1f1RowNum
+        Dim grd1DiffRowNum2 = g1f2RowNum
 
-        Dim llastdRowNum1 = g2f1RowNum
-        Dim llastdRowNum2 = g2f2RowNum
+        Dim grd2DiffRowNum1 = g2f1RowNum
+        Dim grd2DiffRowNum2 = g2f2RowNum
 
-        Dim lllastdRowNum1 = gcf1RowNum
-        Dim lllastdRowNum2 = gcf2RowNum
+        Dim combinedDiffRowNum1 = gcf1RowNum
+        Dim combinedDiffRowNum2 = gcf2RowNum
 
         If Not item1 Is Nothing Then
 
@@ -737,9 +737,9 @@ Public Class Diff
                     lineCount = writeToGrid(diffFormI.grd2, "", diffState.diffDeleted, g2f1RowNum, g2f2RowNum, indicator, diffFormI, item1.state, lineCount)
                     lineCount = writeToGrid(diffFormI.grdDiff, item1.rmObjectText, diffState.diffDeleted, gcf1RowNum, gcf2RowNum, indicator, diffFormI, item1.state, 0)
 
-                    lineCount = writeToGrid(diffFormI.grd1Diff, item1.rmObjectText, diffState.diffDeleted, lastdRowNum1, lastdRowNum2, indicator, diffFormI, item1.state, 0)
-                    lineCount = writeToGrid(diffFormI.grd2diff, "", diffState.diffDeleted, llastdRowNum1, llastdRowNum2, indicator, diffFormI, item1.state, lineCount)
-                    lineCount = writeToGrid(diffFormI.grdCombinedDiff, item1.rmObjectText, diffState.diffDeleted, lllastdRowNum1, lllastdRowNum2, indicator, diffFormI, item1.state, 0)
+                    lineCount = writeToGrid(diffFormI.grd1Diff, item1.rmObjectText, diffState.diffDeleted, grd1DiffRowNum1, grd1DiffRowNum2, indicator, diffFormI, item1.state, 0)
+                    lineCount = writeToGrid(diffFormI.grd2diff, "", diffState.diffDeleted, grd2DiffRowNum1, grd2DiffRowNum2, indicator, diffFormI, item1.state, lineCount)
+                    lineCount = writeToGrid(diffFormI.grdCombinedDiff, item1.rmObjectText, diffState.diffDeleted, combinedDiffRowNum1, combinedDiffRowNum2, indicator, diffFormI, item1.state, 0)
 
                     writeToRtb(diffFormI.rtbRptDiff, item1.rmObjectText, diffState.diffDeleted, fileNo1RowNum, fileNo2RowNum, indicator, diffFormI, 1)
 
@@ -756,11 +756,11 @@ Public Class Diff
                     ' consecutive blocks.
                     lineCount = writeToGrid(diffFormI.grdDiff, item2.rmObjectText, diffState.diffModified, 0, gcf2RowNum, indicator, diffFormI, item1.state, 0)
 
-                    lineCount = writeToGrid(diffFormI.grd1Diff, item1.rmObjectText, diffState.diffModified, lastdRowNum1, lastdRowNum2, indicator, diffFormI, item1.state, 0)
-                    lineCount = writeToGrid(diffFormI.grd2diff, item2.rmObjectText, diffState.diffModified, llastdRowNum1, llastdRowNum2, indicator, diffFormI, item1.state, 0)
+                    lineCount = writeToGrid(diffFormI.grd1Diff, item1.rmObjectText, diffState.diffModified, grd1DiffRowNum1, grd1DiffRowNum2, indicator, diffFormI, item1.state, 0)
+                    lineCount = writeToGrid(diffFormI.grd2diff, item2.rmObjectText, diffState.diffModified, grd2DiffRowNum1, grd2DiffRowNum2, indicator, diffFormI, item1.state, 0)
 
-                    lineCount = writeToGrid(diffFormI.grdCombinedDiff, item1.rmObjectText, diffState.diffModified, lllastdRowNum1, 0, indicator, diffFormI, item1.state, 0)
-                    lineCount = writeToGrid(diffFormI.grdCombinedDiff, item2.rmObjectText, diffState.diffModified, 0, lllastdRowNum2, indicator, diffFormI, item1.state, 0)
+                    lineCount = writeToGrid(diffFormI.grdCombinedDiff, item1.rmObjectText, diffState.diffModified, combinedDiffRowNum1, 0, indicator, diffFormI, item1.state, 0)
+                    lineCount = writeToGrid(diffFormI.grdCombinedDiff, item2.rmObjectText, diffState.diffModified, 0, combinedDiffRowNum2, indicator, diffFormI, item1.state, 0)
 
                     writeToRtb(diffFormI.rtbRptDiff, item1.rmObjectText, diffState.diffModified, fileNo1RowNum, fileNo2RowNum, indicator, diffFormI, 1)
                     writeToRtb(diffFormI.rtbRptDiff, item2.rmObjectText, diffState.diffModified, fileNo1RowNum, fileNo2RowNum, indicator, diffFormI, 2)
@@ -780,11 +780,11 @@ Public Class Diff
                     End If
 
                     If diffFormI.grd1Diff.Rows.Count < diffFormI.grd2diff.Rows.Count Then
-                        lineCount = writeToGrid(diffFormI.grd1Diff, "", diffState.diffDeleted, lastdRowNum1, lastdRowNum2, indicator, diffFormI, item1.state, diffFormI.grd2diff.Rows.Count - diffFormI.grd1Diff.Rows.Count)
+                        lineCount = writeToGrid(diffFormI.grd1Diff, "", diffState.diffDeleted, grd1DiffRowNum1, grd1DiffRowNum2, indicator, diffFormI, item1.state, diffFormI.grd2diff.Rows.Count - diffFormI.grd1Diff.Rows.Count)
                     End If
 
                     If diffFormI.grd1Diff.Rows.Count > diffFormI.grd2diff.Rows.Count Then
-                        lineCount = writeToGrid(diffFormI.grd2diff, "", diffState.diffAdded, llastdRowNum1, llastdRowNum2, indicator, diffFormI, item1.state, diffFormI.grd1Diff.Rows.Count - diffFormI.grd2diff.Rows.Count)
+                        lineCount = writeToGrid(diffFormI.grd2diff, "", diffState.diffAdded, grd2DiffRowNum1, grd2DiffRowNum2, indicator, diffFormI, item1.state, diffFormI.grd1Diff.Rows.Count - diffFormI.grd2diff.Rows.Count)
                     End If
 
             End Select
@@ -803,14 +803,14 @@ Public Class Diff
                     lastShowNo1RowNum = file1RowNum
                     lastShowNo2RowNum = file2RowNum
 
-                    lastdRowNum1 = g1f1RowNum
-                    lastdRowNum2 = g1f2RowNum
+                    grd1DiffRowNum1 = g1f1RowNum
+                    grd1DiffRowNum2 = g1f2RowNum
 
-                    llastdRowNum1 = g2f1RowNum
-                    llastdRowNum2 = g2f2RowNum
+                    grd2DiffRowNum1 = g2f1RowNum
+                    grd2DiffRowNum2 = g2f2RowNum
 
-                    lllastdRowNum1 = gcf1RowNum
-                    lllastdRowNum2 = gcf2RowNum
+                    combinedDiffRowNum1 = gcf1RowNum
+                    combinedDiffRowNum2 = gcf2RowNum
 
                     ' Added items go to grd2 first, so its line count sets how many blank rows
                     ' grd1 receives.
@@ -818,9 +818,9 @@ Public Class Diff
                     lineCount = writeToGrid(diffFormI.grd1, "", diffState.diffAdded, g1f1RowNum, g1f2RowNum, indicator, diffFormI, item2.state, lineCount)
                     lineCount = writeToGrid(diffFormI.grdDiff, item2.rmObjectText, diffState.diffAdded, gcf1RowNum, gcf2RowNum, indicator, diffFormI, item2.state, 0)
 
-                    lineCount = writeToGrid(diffFormI.grd2diff, item2.rmObjectText, diffState.diffAdded, llastdRowNum1, llastdRowNum2, indicator, diffFormI, item2.state, 0)
-                    lineCount = writeToGrid(diffFormI.grd1Diff, "", diffState.diffAdded, lastdRowNum1, lastdRowNum2, indicator, diffFormI, item2.state, lineCount)
-                    lineCount = writeToGrid(diffFormI.grdCombinedDiff, item2.rmObjectText, diffState.diffAdded, lllastdRowNum1, lllastdRowNum2, indicator, diffFormI, item2.state, 0)
+                    lineCount = writeToGrid(diffFormI.grd2diff, item2.rmObjectText, diffState.diffAdded, grd2DiffRowNum1, grd2DiffRowNum2, indicator, diffFormI, item2.state, 0)
+                    lineCount = writeToGrid(diffFormI.grd1Diff, "", diffState.diffAdded, grd1DiffRowNum1, grd1DiffRowNum2, indicator, diffFormI, item2.state, lineCount)
+                    lineCount = writeToGrid(diffFormI.grdCombinedDiff, item2.rmObjectText, diffState.diffAdded, combinedDiffRowNum1, combinedDiffRowNum2, indicator, diffFormI, item2.state, 0)
 
                     fileNo2RowNum = file2RowNum
                     writeToRtb(diffFormI.rtbRptDiff, item2.rmObjectText, diffState.diffAdded, fileNo1RowNum, fileNo2RowNum, indicator, diffFormI, item2.state)
