@@ -128,7 +128,7 @@ Public Class RptOwner
     End Sub
 
     Private Sub btnSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSave.Click
-        Dim lngReportOwnerID As Integer
+        Dim addResult As Integer
         Dim aOwner As RMReportOwner
 
         ' Only the empty string is rejected; a name of spaces alone passes.
@@ -140,9 +140,9 @@ Public Class RptOwner
             If lblRptOwnerInstructions.Text = "Please enter the new Report Owner, and click the 'Save' button to save your changes." Then
 
                 ' add new report owner
-                lngReportOwnerID = CInt(RMdbHelper.addReportOwner(dbPath, txtRptOwnerText.Text))
+                addResult = CInt(RMdbHelper.addReportOwner(dbPath, txtRptOwnerText.Text))
 
-                If lngReportOwnerID = 0 Then
+                If addResult = 0 Then
 
                     MsgBox("Report Owner " & txtRptOwnerText.Text & " has been added to the database")
 
